@@ -13,7 +13,7 @@ Public Class cls_SettingsDB
     ''' </summary>
     Sub New(ByVal Config As String)
         Me.strConfigPath = Config
-        cnSQL = New SqlCeConnection("Data Source=" & strConfigPath & ";password=YOUR_DB_PASSWORD")
+        cnSQL = New SqlCeConnection("Data Source=" & strConfigPath & ";password=DB_PASSWORD_PLACEHOLDER")
         cnSQL.Open()
     End Sub
 
@@ -21,7 +21,7 @@ Public Class cls_SettingsDB
     ''' Builds a new connection, because backup and restore dispose the old one.
     ''' </summary>
     Private Sub ReConnect()
-        cnSQL = New SqlCeConnection("Data Source=" & strConfigPath & ";password=YOUR_DB_PASSWORD")
+        cnSQL = New SqlCeConnection("Data Source=" & strConfigPath & ";password=DB_PASSWORD_PLACEHOLDER")
         cnSQL.Open()
     End Sub
 
@@ -536,7 +536,7 @@ Public Class cls_SettingsDB
     ''' Returns the active safe's name and passes its path, encryption state and ID back by
     ''' reference. The name is "" when there are no safes or an SQL error occurs.
     ''' </summary>
-    Public Function SafeGetActive(ByRef Path As String, ByRef Safe As Boolean, Optional ByRef ID As Integer = 0) As String
+    Public Function SafeGetActive(Optional ByRef Path As String = "", Optional ByRef Safe As Boolean = False, Optional ByRef ID As Integer = 0) As String
         Dim cmdSQL As SqlCeCommand
         Dim drSQL As SqlCeDataReader
         Dim intActive As Integer = 0

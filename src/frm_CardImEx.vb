@@ -128,12 +128,12 @@ Public Class frm_CardImEx
                     ' The help list includes the lock button entry and uses the HELP_TB_1 toolbar
                     ' only when clsSafe reports SAFE; otherwise the lock entry is left out.
                     If clsSafe.SAFE Then
-                        ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.HELP_TB_1, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp", "Help_cmdLock"}, False, False)
+                        ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELPLOCK, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                     Else
-                        ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.HELP_TB_UNSAFE, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp"}, False, False)
+                        ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELP, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp"}, False, False)
                     End If
                 Else
-                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.HELP_TB_UNSAFE, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp"}, False, False)
+                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELP, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp"}, False, False)
                 End If
 
                 ' After ShowHelp returns, this clears the pushed state of the button at position 2

@@ -497,7 +497,7 @@ Partial Public Class frm_Choice
                         ' The edit form is prefilled from the row after it is built and before it
                         ' is shown.
                         frmDB.dtvDB.Items("dtvtxtName").Text = e.DataRow.Item(1)
-                        CType(frmDB.dtvDB.Items("dtvchkSafe"), Resco.Controls.ItemCheckBox).CheckState = CBool(e.DataRow.Item(3))
+                        CType(frmDB.dtvDB.Items("dtvchkSafe"), Resco.Controls.ItemCheckBox).CheckState = IIf(CBool(e.DataRow.Item(3)), CheckState.Checked, CheckState.Unchecked)
                         ' Example: a stored path "\Storage Card\x.sdf" splits into "", "Storage
                         ' Card", ..., so the combo box gets "\Storage Card".
                         CType(frmDB.dtvDB.Items("dtvcbxStorage"), Resco.Controls.ItemComboBox).SelectedItem = "\" & e.DataRow.Item(2).ToString.Split("\")(1)

@@ -263,9 +263,9 @@ Public Class frm_Details
                         ' Help_cmdLock and the HELPU toolbar are added only when the lock icon
                         ' exists, which matches the removal in Load.
                         If clsSafe.SAFE Then
-                            ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.HELPU, "lblHelpCaption", New String() {"Help_Details1", "Help_Details2", "Help_Details3", "Help_Details4", "Help_cmdBack", "Help_cmdHelp", "Help_cmdLock"}, False, False)
+                            ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.BACKHELPLOCK, "lblHelpCaption", New String() {"Help_Details1", "Help_Details2", "Help_Details3", "Help_Details4", "Help_cmdBack", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                         Else
-                            ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.HELPN, "lblHelpCaption", New String() {"Help_Details1", "Help_Details2", "Help_Details3", "Help_Details4", "Help_cmdBack", "Help_cmdHelp"}, False, False)
+                            ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.BACKHELP, "lblHelpCaption", New String() {"Help_Details1", "Help_Details2", "Help_Details3", "Help_Details4", "Help_cmdBack", "Help_cmdHelp"}, False, False)
                         End If
                         Me.WindowState = FormWindowState.Maximized
 

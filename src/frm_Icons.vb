@@ -131,14 +131,14 @@ Public Class frm_Icons : Inherits System.Windows.Forms.Form
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 ' The help for the lock button is only listed when clsSafe.SAFE is set.
                 If clsSafe.SAFE Then
-                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.Help_2Buttons, "lblHelpCaption", _
+                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.BACKHELPLOCK, "lblHelpCaption", _
                              New String() {"Help_Icons1", _
                                            "Help_Icons2", _
                                            "Help_cmdBack", _
                                            "Help_cmdHelp", _
                                            "Help_cmdLock"}, False, False)
                 Else
-                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.Help_1Button, "lblHelpCaption", _
+                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.BACKHELP, "lblHelpCaption", _
                              New String() {"Help_Icons1", _
                                            "Help_Icons2", _
                                            "Help_cmdBack", _

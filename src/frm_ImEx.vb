@@ -114,26 +114,26 @@ Public Class frm_ImEx
         ' Buttons are told apart by their image index, which FillToolBar is expected to set to the
         ' ENUMTBARITEM values.
         Select Case e.Button.ImageIndex()
-            Case ENUMTBARITEM.CANCEL
+            Case TBARITEM.CANCEL
                 ' Setting DialogResult closes the modal form. The Closing handler then decides
                 ' whether the close is allowed.
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
-            Case ENUMTBARITEM.OK
+            Case TBARITEM.OK
                 Me.DialogResult = Windows.Forms.DialogResult.OK
-            Case ENUMTBARITEM.HELP
+            Case TBARITEM.HELP
                 Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 ' When clsSafe.SAFE is set, the help uses the SAFE toolbar and adds the lock
                 ' button's help text. Otherwise the same list is shown without it.
                 If clsSafe.SAFE Then
-                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.SAFE, "lblHelpCaption", New String() {"Help_ImEx1", "Help_ImEx2", "Help_ImEx3", "Help_ImEx4", "Help_ImEx5", "Help_ImEx6", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp", "Help_cmdLock"}, False, False)
+                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELPLOCK, "lblHelpCaption", New String() {"Help_ImEx1", "Help_ImEx2", "Help_ImEx3", "Help_ImEx4", "Help_ImEx5", "Help_ImEx6", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                 Else
-                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.UNSAFE, "lblHelpCaption", New String() {"Help_ImEx1", "Help_ImEx2", "Help_ImEx3", "Help_ImEx4", "Help_ImEx5", "Help_ImEx6", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp"}, False, False)
+                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELP, "lblHelpCaption", New String() {"Help_ImEx1", "Help_ImEx2", "Help_ImEx3", "Help_ImEx4", "Help_ImEx5", "Help_ImEx6", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp"}, False, False)
                 End If
                 ' Releases the pushed state of the toolbar button at index 2 once ShowHelp
                 ' returns.
                 Me.tbarMain.Buttons(2).Pushed = False
-            Case ENUMTBARITEM.LOCK
+            Case TBARITEM.LOCK
                 Lock()
         End Select
     End Sub

@@ -216,7 +216,7 @@ Partial Public Class frm_LogIn
       Me.limgSmall.Images.Add(CType(resources.GetObject("resource41"), System.Drawing.Image))
       Me.limgSmall.ImageSize = New System.Drawing.Size(16, 16)
 
-      Me.ClientSize = New System.Drawing.Size(546, 433)
+      Me.ClientSize = New System.Drawing.Size(240, 320)
       Me.Controls.Add(Me.advL_MenuSys)
       Me.Controls.Add(Me.pnlLogIn)
       Me.Controls.Add(Me.tbarMain)

@@ -96,9 +96,9 @@ Partial Public Class frm_PWGen
         ' Buttons are told apart by image index rather than position; setting DialogResult on Back
         ' asks the form to close, which the Closing handler may still cancel.
         Select Case e.Button.ImageIndex
-            Case TBBTYPE.CANCEL
+            Case TBARITEM.BACK
                 Me.DialogResult = DialogResult.OK
-            Case TBBTYPE.HELP
+            Case TBARITEM.HELP
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 Dim limgSmall As ImageList
@@ -107,16 +107,16 @@ Partial Public Class frm_PWGen
                     ' The lock help topic is listed only in safe mode, matching the toolbar that
                     ' has a lock button.
                     If clsSafe.SAFE Then
-                        ShowHelp(Nothing, limgSmall, TBARTYPE.SAFE, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp", "Help_cmdLock"}, False, False)
+                        ShowHelp(Nothing, limgSmall, TBARTYPE.BACKHELPLOCK, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                     Else
-                        ShowHelp(Nothing, limgSmall, TBARTYPE.NORMAL, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp"}, False, False)
+                        ShowHelp(Nothing, limgSmall, TBARTYPE.BACKHELP, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp"}, False, False)
                     End If
                     .limgSmall = limgSmall
                 End With
                 ' Assumes the help button sits at position 1 and clears its pushed state once help
                 ' has closed.
                 tbarMain.Buttons(1).Pushed = False
-            Case TBBTYPE.LOCK
+            Case TBARITEM.LOCK
                 Lock()
         End Select
     End Sub

@@ -1,0 +1,22 @@
+''' <summary>
+''' Shows a form full screen: no border or caption, maximized over the whole screen.
+''' </summary>
+Public Class clsFullScreen
+
+#Region "Vars"
+
+    Private frmTarget As Form
+
+#End Region
+
+#Region "Methods"
+
+    Public Sub New(ByVal Target As Form)
+        frmTarget = Target
+        frmTarget.FormBorderStyle = FormBorderStyle.None
+        frmTarget.WindowState = FormWindowState.Maximized
+    End Sub
+
+#End Region
+
+End Class
