@@ -345,6 +345,7 @@ Namespace Resco.Controls
         Public Sub New()
             lblLabel = New System.Windows.Forms.Label
             lblLabel.AutoSize = False
+            lblLabel.UseMnemonic = False
             lblLabel.Visible = False
             AddHandler lblLabel.Click, AddressOf Part_Click
             ctlEditor = CreateEditor()
@@ -858,6 +859,7 @@ Namespace Resco.Controls
 
         Protected Friend Overrides Function CreateEditor() As System.Windows.Forms.Control
             chkEdit = New System.Windows.Forms.CheckBox
+            chkEdit.UseMnemonic = False
             Return chkEdit
         End Function
 
@@ -945,6 +947,7 @@ Namespace Resco.Controls
         Protected Friend Overrides Function CreateEditor() As System.Windows.Forms.Control
             lblLink = New System.Windows.Forms.Label
             lblLink.AutoSize = False
+            lblLink.UseMnemonic = False
             lblLink.Cursor = Cursors.Hand
             Return lblLink
         End Function
