@@ -239,7 +239,7 @@ Public Module modMain
         ' The device shows the toolbar in the menu bar below the screen; here it goes below the
         ' form's panels, and the form grows by its height (once).
         ToolBar.Visible = ToolBar.Buttons.Count > 0
-        If ToolBar.Visible And ToolBar.Dock <> DockStyle.Bottom Then
+        If ToolBar.Buttons.Count > 0 And ToolBar.Dock <> DockStyle.Bottom Then
             ToolBar.Dock = DockStyle.Bottom
             Dim frmParent As Form = ToolBar.FindForm()
             If Not frmParent Is Nothing Then frmParent.ClientSize = New Size(frmParent.ClientSize.Width, frmParent.ClientSize.Height + ToolBar.Height)

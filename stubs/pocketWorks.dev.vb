@@ -62,7 +62,6 @@ Namespace pocketWorks.dev.Audio
         ''' position when the recording ends).
         ''' </summary>
         Public Sub RecordFor(ByVal stWave As Stream, ByVal iSeconds As Integer, ByVal sfFormat As SoundFormats)
-            If boolRecording Then Throw New InvalidOperationException("A recording is already running.")
             Me.stWave = stWave
             Me.iSeconds = iSeconds
             Me.sfFormat = sfFormat
