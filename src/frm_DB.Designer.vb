@@ -104,7 +104,7 @@ Partial Class frm_DB
         Me.dtvDB.Items.Add(dtvDB_txtPassword)
         Me.dtvDB.Items.Add(dtvDB_Delimiter04)
         Me.dtvDB.Items.Add(dtvDB_txtPasswordRep)
-        Me.dtvDB.LabelWidth = 80
+        Me.dtvDB.LabelWidth = 110
         Me.dtvDB.Location = New System.Drawing.Point(0, 36)
         Me.dtvDB.Size = New System.Drawing.Size(240, 236)
         Me.pnlCaption.Controls.Add(Me.lblDBCaption)

@@ -133,15 +133,15 @@ Public Class frm_Maintenance
             Me.lblMaintenanceCaption.Text = .getMessage("mitDatabaseMaintenance")
 
             With CType(Me.dtvMaintenance.Items("dtvcbxAction"), Resco.Controls.ItemComboBox)
-                .Label = intLT.getMessage("dtvMaintenancecbxAction")
+                .Label = intLT.getMessage("dtvCardImExcbxAction")
                 .Add(intLT.getMessage("dtvMaintenancecbxAction_Clean"))
                 .Add(intLT.getMessage("dtvMaintenancecbxAction_BackUp"))
                 .Add(intLT.getMessage("dtvMaintenancecbxAction_Restore"))
             End With
-            Me.dtvMaintenance.Items("dtvcbxSafe").Label = .getMessage("lblDatabase")
+            Me.dtvMaintenance.Items("dtvcbxSafe").Label = .getMessage("dtvMaintenancecbxSafe")
             Me.dtvMaintenance.Items("dtvtxtPassword").Label = .getMessage("dtvLogIntxtPassword")
             Me.dtvMaintenance.Items("dtvcbxLocation").Label = .getMessage("dtvDBAddcbxLocation")
-            Me.dtvMaintenance.Items("dtvcbxFile").Label = .getMessage("dtvDBAddcbxFile")
+            Me.dtvMaintenance.Items("dtvcbxFile").Label = .getMessage("dtvCardImExcbxFile")
             Me.dtvMaintenance.Items("dtvtxtFileName").Label = .getMessage("dtvCardImExtxtFileName")
         End With
     End Sub

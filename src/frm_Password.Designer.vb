@@ -90,7 +90,7 @@ Partial Class frm_Password
         Me.dtvPassword.Items.Add(dtvPassword_txtPassword)
         Me.dtvPassword.Items.Add(dtvPassword_Delimiter03)
         Me.dtvPassword.Items.Add(dtvPassword_txtPasswordRep)
-        Me.dtvPassword.LabelWidth = 80
+        Me.dtvPassword.LabelWidth = 110
         Me.dtvPassword.Location = New System.Drawing.Point(0, 36)
         Me.dtvPassword.Size = New System.Drawing.Size(240, 236)
         Me.pnlCaption.Controls.Add(Me.lblPasswordCaption)

@@ -134,7 +134,6 @@ Namespace Resco.Controls
         Private itmSelected As Item
         Private iLabelWidth As Integer = 80
         Private iSeparatorWidth As Integer = 2
-        Private iScrollbarWidth As Integer = 13
 
         Public Sub New()
             colItems = New ItemCollection(Me)
@@ -171,14 +170,7 @@ Namespace Resco.Controls
         End Property
 
         ''' <summary>Accepted; the scroll bar has the system's width.</summary>
-        Public Property ScrollbarWidth() As Integer
-            Get
-                Return iScrollbarWidth
-            End Get
-            Set(ByVal value As Integer)
-                iScrollbarWidth = value
-            End Set
-        End Property
+        Public Property ScrollbarWidth As Integer = 13
 
         ''' <summary>The item whose editor has (or last had) the focus; setting it focuses it.</summary>
         Public Property SelectedItem() As Item
@@ -218,6 +210,8 @@ Namespace Resco.Controls
 
         ''' <summary>Places every row; runs whenever items, sizes or visibility change.</summary>
         Friend Sub LayoutItems()
+            ' The Panel's constructor may resize before the collection exists.
+            If colItems Is Nothing Then Return
             Dim iY As Integer = Me.AutoScrollPosition.Y
             Dim iTotal As Integer = 0
             Dim iWidth As Integer = Me.Width
@@ -328,7 +322,6 @@ Namespace Resco.Controls
         Friend lblLabel As System.Windows.Forms.Label
         Friend ctlEditor As System.Windows.Forms.Control
 
-        Private strName As String = ""
         Private strText As String = ""
         Private iHeight As Integer = 16
         Private iLabelHeight As Integer = 0
@@ -340,7 +333,6 @@ Namespace Resco.Controls
         Private colTextBack As Color = Color.Empty
         Private eLabelAlign As HorizontalAlignment = HorizontalAlignment.Left
         Private eTextAlign As HorizontalAlignment = HorizontalAlignment.Left
-        Private objTag As Object
 
         Public Sub New()
             lblLabel = New System.Windows.Forms.Label
@@ -374,14 +366,7 @@ Namespace Resco.Controls
 
 #Region "Properties"
 
-        Public Property Name() As String
-            Get
-                Return strName
-            End Get
-            Set(ByVal value As String)
-                strName = value
-            End Set
-        End Property
+        Public Property Name As String = ""
 
         Public Overridable Property Text() As String
             Get
@@ -463,14 +448,7 @@ Namespace Resco.Controls
             End Set
         End Property
 
-        Public Property Tag() As Object
-            Get
-                Return objTag
-            End Get
-            Set(ByVal value As Object)
-                objTag = value
-            End Set
-        End Property
+        Public Property Tag As Object
 
         Public Property TextForeColor() As Color
             Get
@@ -742,7 +720,6 @@ Namespace Resco.Controls
         Inherits Item
 
         Private WithEvents cbxEdit As System.Windows.Forms.ComboBox
-        Private eDropDownStyle As RescoComboBoxStyle = RescoComboBoxStyle.DropDownList
 
         Protected Friend Overrides Function CreateEditor() As System.Windows.Forms.Control
             cbxEdit = New System.Windows.Forms.ComboBox
@@ -758,14 +735,7 @@ Namespace Resco.Controls
         End Property
 
         ''' <summary>Both styles are a pick list (no typing).</summary>
-        Public Property DropDownStyle() As RescoComboBoxStyle
-            Get
-                Return eDropDownStyle
-            End Get
-            Set(ByVal value As RescoComboBoxStyle)
-                eDropDownStyle = value
-            End Set
-        End Property
+        Public Property DropDownStyle As RescoComboBoxStyle = RescoComboBoxStyle.DropDownList
 
         ''' <summary>The selected entry's text; setting it selects the entry with that text.</summary>
         Public Overrides Property Text() As String
@@ -854,7 +824,6 @@ Namespace Resco.Controls
         Inherits Item
 
         Private WithEvents chkEdit As System.Windows.Forms.CheckBox
-        Private boolQuickChange As Boolean = True
         Private eLastState As CheckState = System.Windows.Forms.CheckState.Unchecked
 
         Protected Friend Overrides Function CreateEditor() As System.Windows.Forms.Control
@@ -913,14 +882,7 @@ Namespace Resco.Controls
         End Property
 
         ''' <summary>Accepted; a click always toggles the box.</summary>
-        Public Property QuickChange() As Boolean
-            Get
-                Return boolQuickChange
-            End Get
-            Set(ByVal value As Boolean)
-                boolQuickChange = value
-            End Set
-        End Property
+        Public Property QuickChange As Boolean = True
 
         ''' <summary>Mono raises only one of the two events for a change: one ItemChanged per change.</summary>
         Private Sub chkEdit_CheckStateChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkEdit.CheckStateChanged, chkEdit.CheckedChanged
