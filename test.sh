@@ -11,4 +11,9 @@ if [ -n "$need" ]; then
   apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need >/dev/null
 fi
 export MONO_IOMAP=all
-xvfb-run -a -s "-screen 0 1024x768x24" dotnet test tests/myCodes.Tests.vbproj "$@"
+log=$(mktemp)
+timeout 1800 xvfb-run -a -s "-screen 0 1024x768x24" dotnet test tests/myCodes.Tests.vbproj "$@" 2>&1 | tee "$log"
+rc=${PIPESTATUS[0]}
+sed -n 's/.*Failed: *\([0-9]*\), Passed: *\([0-9]*\),.*/\2 passed, \1 failed/p' "$log"
+rm -f "$log"
+exit $rc
