@@ -213,6 +213,8 @@ Partial Class frm_Help
         RowTemplate2.Name = "Overview"
         Me.ladvHelp.Templates.Add(RowTemplate1)
         Me.ladvHelp.Templates.Add(RowTemplate2)
+        ' The help panel's size; FillToolBar adds the toolbar below it.
+        Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Controls.Add(Me.pnlHelp)
         Me.Controls.Add(Me.tbarMain)
         Me.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
