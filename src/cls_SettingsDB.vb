@@ -715,12 +715,12 @@ Public Class cls_SettingsDB
             If Create Then
                 ' The new path swaps the unsafe extension for the safe one, or the reverse.
                 ' Replace changes every occurrence in the path. If the target already exists, the
-                ' method returns before the safe is closed.
+                ' method returns before the safe is closed, and ends its transaction first.
                 strNewPath = strPath.Replace(strExtensionDatabaseUnSafe, strExtensionDatabaseSafe)
             Else
                 strNewPath = strPath.Replace(strExtensionDatabaseSafe, strExtensionDatabaseUnSafe)
             End If
-            If File.Exists(strNewPath) Then Return False
+            If File.Exists(strNewPath) Then cnTrans.Rollback() : Return False
 
             modMain.clsSafe.SafeClose()
             cmdSQL = New SqlCeCommand()
