@@ -815,9 +815,10 @@ Public Class cls_SafeDB
                     Dim FilePath As String = DRead.GetString(0)
                     Dim fs As FileStream
                     Dim bw As BinaryWriter
-                    ' A row that is already checked out returns True without writing anything, so
-                    ' an existing copy on disk is never overwritten.
-                    If DRead.GetInt32(2) = 1 Then
+                    ' A row that is already checked out returns True without writing anything while
+                    ' its copy is on disk, so that copy is never overwritten; a copy that is gone
+                    ' (deleted by a restore that replaces it) is written anew.
+                    If DRead.GetInt32(2) = 1 AndAlso File.Exists(FilePath) Then
                         Return True
                     End If
 

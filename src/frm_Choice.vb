@@ -628,7 +628,7 @@ Partial Public Class frm_Choice
                                         ' "\My Documents\a.txt" loses its last segment "a.txt" and
                                         ' the trailing "\", which leaves "\My Documents" as the
                                         ' folder to test.
-                                        If File.Exists(e.DataRow.Item(2).ToString.Split(vbCrLf)(0)) Or Not Directory.Exists(e.DataRow.Item(2).ToString.Split(vbCrLf)(0).Replace(e.DataRow.Item(2).ToString.Split(vbCrLf)(0).Split("\")(e.DataRow.Item(2).ToString.Split(vbCrLf)(0).Split("\").Length - 1), "").TrimEnd("\")) Then
+                                        If File.Exists(e.DataRow.Item(2).ToString.Split(vbCrLf)(0)) Or Not Directory.Exists(e.DataRow.Item(2).ToString.Split(vbCrLf)(0).Replace(e.DataRow.Item(2).ToString.Split(vbCrLf)(0).Split("\"c, "/"c)(e.DataRow.Item(2).ToString.Split(vbCrLf)(0).Split("\"c, "/"c).Length - 1), "").TrimEnd("\"c, "/"c)) Then
                                             Windows.Forms.Cursor.Current = Cursors.Default
                                             MessageBox.Show(intLT.getMessage("msgInf_FileFolder"), intLT.getMessage("msgCapt_Notice"), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                                             Dim sfdSave As New SaveFileDialog
@@ -644,7 +644,7 @@ Partial Public Class frm_Choice
                                                 If File.Exists(sfdSave.FileName) Then File.Delete(sfdSave.FileName)
                                                 If clsSafe.FileEditPath(e.DataRow.Item(0), sfdSave.FileName) Then
                                                     If clsSafe.FileCheckOut(e.DataRow.Item(0)) Then
-                                                        If MessageBox.Show(String.Format(intLT.getMessage("msgInf_FileCheckedOut"), sfdSave.FileName), intLT.getMessage("msgCapt_Notice"), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then OpenNETCF.Diagnostics.Process.Start(e.DataRow.Item(2).ToString.Split(vbCrLf)(0), "")
+                                                        If MessageBox.Show(String.Format(intLT.getMessage("msgInf_FileCheckedOut"), sfdSave.FileName), intLT.getMessage("msgCapt_Notice"), MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then OpenNETCF.Diagnostics.Process.Start(sfdSave.FileName, "")
                                                         LoadData()
                                                     End If
                                                     Exit While
