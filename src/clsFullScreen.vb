@@ -14,6 +14,8 @@ Public Class clsFullScreen
     Public Sub New(ByVal Target As Form)
         frmTarget = Target
         frmTarget.FormBorderStyle = FormBorderStyle.None
+        ' Without a window manager (X without one) Maximized alone leaves the size as it is.
+        frmTarget.Bounds = Screen.PrimaryScreen.Bounds
         frmTarget.WindowState = FormWindowState.Maximized
     End Sub
 

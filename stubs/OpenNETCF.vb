@@ -677,9 +677,12 @@ Namespace OpenNETCF.Diagnostics
 
         ''' <summary>
         ''' Starts a program, or opens a document with its program, with the given arguments.
+        ''' The device's paths use backslashes; its browser (iexplore.exe) is the desktop's default
+        ''' handler of the address.
         ''' </summary>
         Public Shared Function Start(ByVal FileName As String, ByVal Arguments As String) As System.Diagnostics.Process
-            Return System.Diagnostics.Process.Start(FileName, Arguments)
+            If FileName.ToLower = "iexplore.exe" Then Return System.Diagnostics.Process.Start(Arguments)
+            Return System.Diagnostics.Process.Start(FileName.Replace(""c, System.IO.Path.DirectorySeparatorChar), Arguments)
         End Function
 
     End Class
