@@ -186,7 +186,24 @@ Public Module modMain
         OpenNETCF.Windows.Forms.ApplicationEx.AddMessageFilter(clsIdleTimer)
 
         frmLogIn = New frm_LogIn
+        AddHandler frmLogIn.FormClosing, AddressOf QuitClosing
         Application.Run(frmLogIn)
+    End Sub
+
+    ''' <summary>
+    ''' Under Mono a quit (Application.Exit) from a modal screen, such as frm_Main's menu, hides the
+    ''' windows but leaves the login screen's message loop running: the program then ends as soon
+    ''' as no window shows any more.
+    ''' </summary>
+    Private Sub QuitClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+        If e.CloseReason = CloseReason.ApplicationExitCall Then AddHandler Application.Idle, AddressOf QuitWhenHidden
+    End Sub
+
+    Private Sub QuitWhenHidden(ByVal sender As Object, ByVal e As EventArgs)
+        For Each frm As Form In Application.OpenForms
+            If frm.Visible Then Exit Sub
+        Next
+        Environment.Exit(0)
     End Sub
 
 #End Region

@@ -682,7 +682,7 @@ Namespace OpenNETCF.Diagnostics
         ''' </summary>
         Public Shared Function Start(ByVal FileName As String, ByVal Arguments As String) As System.Diagnostics.Process
             If FileName.ToLower = "iexplore.exe" Then Return System.Diagnostics.Process.Start(Arguments)
-            Return System.Diagnostics.Process.Start(FileName.Replace(""c, System.IO.Path.DirectorySeparatorChar), Arguments)
+            Return System.Diagnostics.Process.Start(FileName.Replace("\"c, System.IO.Path.DirectorySeparatorChar), Arguments)
         End Function
 
     End Class
