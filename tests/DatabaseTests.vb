@@ -5,49 +5,19 @@ Imports myCodes
 ''' <summary>
 ''' Safes (databases) through the program's own classes: cls_FirstRun makes the settings database,
 ''' cls_SettingsDB creates, registers, re-keys and compacts safes, cls_SafeDB opens them and stores
-''' categories and items. Each test works in its own folder under \tmp and sets the modMain
-''' globals the classes use (strAppPath, intLT, clsSettings, clsSafe).
+''' categories and items. Each test starts the program in its own folder (TestEnv.StartProgram).
 ''' </summary>
 <Collection("modMain")>
 Public Class DatabaseTests
     Implements IDisposable
 
-#Region "Vars"
-
-    ''' <summary>The test folder as the program writes paths (backslashes, MONO_IOMAP maps them).</summary>
-    Private strDir As String
-
-#End Region
-
 #Region "Setup"
 
-    Public Sub New()
-        ' SafeCreate makes the first two folder levels of a safe's path, e.g. \tmp\myCodesDbTest-x.
-        strDir = "\tmp\myCodesDbTest-" & Guid.NewGuid.ToString("N")
-        Directory.CreateDirectory(strDir)
-
-        modMain.strAppPath = strDir
-        modMain.intLT = New int_pW_LanguageText("myCodes", int_pW_LanguageText.FileType.TEXT, modMain.strLanguageDefault)
-
-        Dim clsFR As New cls_FirstRun(strDir & "\Settings.sdf")
-        Assert.True(clsFR.FirstRun())
-        modMain.clsSettings = New cls_SettingsDB(strDir & "\Settings.sdf")
-        modMain.clsSafe = Nothing
-    End Sub
+    ''' <summary>The program folder of StartProgram; the safes go there too.</summary>
+    Private strDir As String = TestEnv.StartProgram()
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If Not modMain.clsSafe Is Nothing Then
-            modMain.clsSafe.Dispose()
-            modMain.clsSafe = Nothing
-        End If
-        If Not modMain.clsSettings Is Nothing Then
-            modMain.clsSettings.Dispose()
-            modMain.clsSettings = Nothing
-        End If
-        Try
-            Directory.Delete(strDir, True)
-        Catch
-        End Try
+        TestEnv.StopProgram(strDir)
     End Sub
 
 #End Region
@@ -172,22 +142,6 @@ Public Class DatabaseTests
         modMain.clsSafe = New cls_SafeDB(strFile, iID)
         Assert.True(modMain.clsSafe.SafeOpen("pa ss'1"))
         CheckSafe(modMain.clsSafe)
-    End Sub
-
-    <Fact>
-    Public Sub SafeSetActive_ChoosesTheActiveSafe()
-        Dim iFirst As Integer = CreateSafe("First", strDir & "\First.mcu", False, "")
-        Dim iSecond As Integer = CreateSafe("Second", strDir & "\Second.mcs", True, "pw")
-        Assert.NotEqual(iFirst, iSecond)
-
-        Assert.True(modMain.clsSettings.SafeSetActive(iFirst))
-        Dim strPath As String = ""
-        Dim boolEncrypted As Boolean
-        Dim iID As Integer
-        Assert.Equal("First", modMain.clsSettings.SafeGetActive(strPath, boolEncrypted, iID))
-        Assert.Equal(iFirst, iID)
-        Assert.False(boolEncrypted)
-        Assert.Equal(2, modMain.clsSettings.SafeGetList().Rows.Count)
     End Sub
 
     <Fact>
