@@ -28,8 +28,6 @@ Namespace Resco.Controls
         MiddleCenter = 0
         MiddleRight = 1
         MiddleLeft = 2
-        TopCenter = 3
-        TopRight = 4
         TopLeft = 5
         BottomCenter = 6
         BottomRight = 7
@@ -204,9 +202,9 @@ Namespace Resco.Controls
             Dim iX As Integer = rctCell.X
             Dim iY As Integer = rctCell.Y
             Select Case alAlignment
-                Case Alignment.TopCenter, Alignment.MiddleCenter, Alignment.BottomCenter
+                Case Alignment.MiddleCenter, Alignment.BottomCenter
                     iX = rctCell.X + (rctCell.Width - szContent.Width) \ 2
-                Case Alignment.TopRight, Alignment.MiddleRight, Alignment.BottomRight
+                Case Alignment.MiddleRight, Alignment.BottomRight
                     iX = rctCell.Right - szContent.Width
             End Select
             Select Case alAlignment
@@ -335,9 +333,9 @@ Namespace Resco.Controls
             If Not AutoHeight Then sfText.FormatFlags = StringFormatFlags.NoWrap
             sfText.Trimming = StringTrimming.EllipsisCharacter
             Select Case Alignment
-                Case Alignment.TopCenter, Alignment.MiddleCenter, Alignment.BottomCenter
+                Case Alignment.MiddleCenter, Alignment.BottomCenter
                     sfText.Alignment = StringAlignment.Center
-                Case Alignment.TopRight, Alignment.MiddleRight, Alignment.BottomRight
+                Case Alignment.MiddleRight, Alignment.BottomRight
                     sfText.Alignment = StringAlignment.Far
                 Case Else
                     sfText.Alignment = StringAlignment.Near
