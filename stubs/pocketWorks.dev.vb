@@ -120,8 +120,8 @@ Namespace pocketWorks.dev.Audio
             iDataLength = CInt(Math.Floor(dblSeconds * iRate)) * iBlockAlign
             ' RIFF chunks have an even length: an odd data chunk gets a pad byte.
             iPad = iDataLength Mod 2
-            ' Silence is the middle value: 128 for unsigned 8-bit samples, 0 for signed 16-bit ones.
-            If iBits = 8 Then bytSilence = 128 Else bytSilence = 0
+            ' Silence is the middle value of unsigned 8-bit samples.
+            bytSilence = 128
 
             bwWave.Write(System.Text.Encoding.ASCII.GetBytes("RIFF"))
             bwWave.Write(4 + (8 + 16) + (8 + iDataLength + iPad))
