@@ -11,8 +11,8 @@ Public Class cls_Assistent
     ''' Welcomes the user, shows the first steps (help pages with the overview, images from
     ''' Images) and then opens frm_DB for a new safe, which creates the safe and makes it the
     ''' active one. If no safe is created, the user chooses: try again (Yes), go on to the login
-    ''' screen without a safe (No) or quit the program (Cancel). Returns False only after Cancel;
-    ''' the program is then ending and the login screen must not show.
+    ''' screen without a safe (No) or quit the program (Cancel). Cancel ends the process at once:
+    ''' the login screen is still loading, and Application.Exit there fails under Mono.
     ''' </summary>
     Public Function Assistent(ByVal Images As ImageList) As Boolean
 
@@ -40,7 +40,7 @@ Public Class cls_Assistent
                     ' The login screen offers New safe as well.
                     Return True
                 Case DialogResult.Cancel
-                    Application.Exit()
+                    Environment.Exit(0)
                     Return False
             End Select
         Loop

@@ -676,13 +676,17 @@ Namespace OpenNETCF.Diagnostics
         End Sub
 
         ''' <summary>
-        ''' Starts a program, or opens a document with its program, with the given arguments.
-        ''' The device's paths use backslashes; its browser (iexplore.exe) is the desktop's default
-        ''' handler of the address.
+        ''' Opens a document (FileName, no Arguments) with its program, or an address given to the
+        ''' device's browser (iexplore.exe) in the desktop's default browser; both are handed to the
+        ''' desktop's xdg-open, which Mono's shell execute finds but does not run. The device's paths
+        ''' use backslashes.
         ''' </summary>
         Public Shared Function Start(ByVal FileName As String, ByVal Arguments As String) As System.Diagnostics.Process
-            If FileName.ToLower = "iexplore.exe" Then Return System.Diagnostics.Process.Start(Arguments)
-            Return System.Diagnostics.Process.Start(FileName.Replace("\"c, System.IO.Path.DirectorySeparatorChar), Arguments)
+            Dim strTarget As String = FileName.Replace("\"c, System.IO.Path.DirectorySeparatorChar)
+            If FileName.ToLower = "iexplore.exe" Then strTarget = Arguments
+            Dim psiOpen As New System.Diagnostics.ProcessStartInfo("xdg-open", """" & strTarget.Replace("""", "\""") & """")
+            psiOpen.UseShellExecute = False
+            Return System.Diagnostics.Process.Start(psiOpen)
         End Function
 
     End Class

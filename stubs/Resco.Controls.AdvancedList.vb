@@ -1065,12 +1065,13 @@ Namespace Resco.Controls
         End Sub
 
         ''' <summary>
-        ''' The index of the first cell of the row (placed at iTop) that holds the point, or -1.
+        ''' The index of the cell of the row (placed at iTop) that holds the point, or -1. Where cells
+        ''' overlap, the one drawn last (on top) gets it.
         ''' </summary>
         Private Function HitCell(ByVal tmplRow As RowTemplate, ByVal rowData As Row, ByVal iTop As Integer, ByVal iWidth As Integer, ByVal ptHit As Point) As Integer
             Dim rctCells() As Rectangle = Nothing
             LayoutRow(tmplRow, rowData, iWidth, rctCells)
-            For iCell As Integer = 0 To rctCells.Length - 1
+            For iCell As Integer = rctCells.Length - 1 To 0 Step -1
                 Dim rctCell As Rectangle = rctCells(iCell)
                 rctCell.Offset(0, iTop)
                 If rctCell.Contains(ptHit) Then Return iCell

@@ -71,11 +71,13 @@ Public Class FileTests
                            Assert.False(File.Exists(strFile))
                            Assert.Equal(1, frmList.ladvChoice.DataRows.Count)
 
-                           ' Check out to the folder it came from: the same bytes.
-                           Dim saOut() As String = AnswerKeep("No")
+                           ' Check out to the folder it came from: the same bytes, opened on Yes.
+                           Dim fnOpened As Func(Of String) = TestEnv.FakeXdgOpen(strDir)
+                           Dim saOut() As String = AnswerKeep("Yes")
                            ClickRow(frmList, 0, 187)
                            Assert.Equal(String.Format(modMain.intLT.getMessage("msgInf_FileCheckedOut"), strFile), saOut(0))
                            Assert.Equal(baFirst, File.ReadAllBytes(strFile))
+                           Assert.Equal(strFile, fnOpened())
 
                            ' Check in a changed file: the safe takes it and the copy goes.
                            File.WriteAllBytes(strFile, baChanged)

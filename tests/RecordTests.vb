@@ -354,6 +354,7 @@ Public Class RecordTests
             Dim iWeb As Integer = NewSafeWithCategory(strDir)
             Assert.True(modMain.clsSafe.ItemAdd(iWeb, "Login", New String() {"Mail", "me", "s3cret", "http://mail.example"}))
             frmMain = ShowMain()
+            Dim fnOpened As Func(Of String) = TestEnv.FakeXdgOpen(strDir)
             Dim lstValues As New List(Of String)
             Dim boolFull As Boolean
             TestEnv.OnDialog(Sub(frm)
@@ -368,11 +369,16 @@ Public Class RecordTests
                                  lstValues.Add(Clipboard.GetText())
                                  TapCell(lst, 1, 2)
                                  lstValues.Add(Clipboard.GetText())
+                                 ' The title's copy icon lies under its value cell's right end.
+                                 TapCell(lst, 0, 2)
+                                 lstValues.Add(Clipboard.GetText())
+                                 TapCell(lst, 3, 2)
+                                 lstValues.Add(fnOpened())
                                  TapCell(lst, -2, 0)
                              End Sub)
             TapCell(frmMain.ladvMain, 0, 4)
             Assert.True(boolFull)
-            Assert.Equal(New String() {"StandardRow=Mail", "ValueRow=me", "PasswordRow=s3cret", "URLRow=http://mail.example", "s3cret", "s3cret", "me"}, lstValues.ToArray)
+            Assert.Equal(New String() {"StandardRow=Mail", "ValueRow=me", "PasswordRow=s3cret", "URLRow=http://mail.example", "s3cret", "s3cret", "me", "Mail", "http://mail.example"}, lstValues.ToArray)
             Assert.Equal(0, TestEnv.PendingDialogs)
         Finally
             If Not frmMain Is Nothing Then frmMain.Dispose()

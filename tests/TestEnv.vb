@@ -75,6 +75,25 @@ Public Module TestEnv
         Return iID
     End Function
 
+    ''' <summary>
+    ''' Puts an xdg-open first on PATH that writes what it is handed to Opened.txt in strDir, and
+    ''' returns a function that waits (up to 10 s) for that text.
+    ''' </summary>
+    Public Function FakeXdgOpen(ByVal strDir As String) As Func(Of String)
+        Dim strBin As String = strDir.Replace("\", "/") & "/bin"
+        Directory.CreateDirectory(strBin)
+        File.WriteAllText(strBin & "/xdg-open", "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > " & strBin & "/Opened.txt" & vbLf)
+        Diagnostics.Process.Start("chmod", "+x " & strBin & "/xdg-open").WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", strBin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Return Function()
+                   For i As Integer = 1 To 100
+                       If File.Exists(strBin & "/Opened.txt") Then Return File.ReadAllText(strBin & "/Opened.txt")
+                       Threading.Thread.Sleep(100)
+                   Next
+                   Return ""
+               End Function
+    End Function
+
 #End Region
 
 #Region "Driving the screens"
