@@ -27,7 +27,7 @@ Public Class cls_FirstRun
 
     Public Sub Dispose()
 
-        If cnSQL.State = ConnectionState.Open Then
+        If Not cnSQL Is Nothing Then
             cnSQL.Close()
             cnSQL.Dispose()
             cnSQL = Nothing

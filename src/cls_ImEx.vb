@@ -211,10 +211,12 @@ Public Class cls_ImEx
                 cmdInsert = New SqlCeCommand
                 cmdInsert.CommandType = CommandType.Text
                 cmdInsert.Connection = cnSQL
+                cmdInsert.Transaction = cnTrans
 
                 cmdGetCatID = New SqlCeCommand
                 cmdGetCatID.CommandType = CommandType.Text
                 cmdGetCatID.Connection = cnSQL
+                cmdGetCatID.Transaction = cnTrans
 
 
                 ' The file's tables must be named tblCategory and tblContent, with the columns
@@ -342,7 +344,7 @@ Public Class cls_ImEx
             builder.Append(vbCrLf)
             ' Element names are the localized label texts, so the tags in the file depend on the
             ' UI language.
-            builder.Append("     <" & intLT.getMessage("lblDatabase") & ">" & clsSettings.SafeGetActive & "</" & intLT.getMessage("lblDatabase") & ">")
+            builder.Append("     <" & intLT.getMessage("lblDatabase") & ">" & XMLEscape(clsSettings.SafeGetActive) & "</" & intLT.getMessage("lblDatabase") & ">")
             builder.Append(vbCrLf)
             builder.Append("     <" & intLT.getMessage("lblExportDate") & ">" & System.DateTime.Now.ToLongDateString & "</" & intLT.getMessage("lblExportDate") & ">")
             builder.Append(vbCrLf)
@@ -368,9 +370,9 @@ Public Class cls_ImEx
             While drMain.Read()
                 builder.Append(" <Category>")
                 builder.Append(vbCrLf)
-                builder.Append("     <" & intLT.getMessage("lblName") & ">" & drMain("Name").ToString & "</" & intLT.getMessage("lblName") & ">")
+                builder.Append("     <" & intLT.getMessage("lblName") & ">" & XMLEscape(drMain("Name").ToString) & "</" & intLT.getMessage("lblName") & ">")
                 builder.Append(vbCrLf)
-                builder.Append("     <" & intLT.getMessage("lblDescription") & ">" & drMain("Description").ToString & "</" & intLT.getMessage("lblDescription") & ">")
+                builder.Append("     <" & intLT.getMessage("lblDescription") & ">" & XMLEscape(drMain("Description").ToString) & "</" & intLT.getMessage("lblDescription") & ">")
                 builder.Append(vbCrLf)
 
                 ' get the items of this category
@@ -392,7 +394,7 @@ Public Class cls_ImEx
                     ' gives Field03. The same name reads the label from the card and the value
                     ' from the item.
                     For cnt = 0 To CInt(drowCard("FieldCount")) - 1
-                        builder.Append("         <Field" & cnt.ToString.PadLeft(2, "0"c) & " Name=""" & drowCard("Field" & cnt.ToString.PadLeft(2, "0"c)).ToString & """>" & drItems("Field" & cnt.ToString.PadLeft(2, "0"c)).ToString & "</Field" & cnt.ToString.PadLeft(2, "0"c) & ">")
+                        builder.Append("         <Field" & cnt.ToString.PadLeft(2, "0"c) & " Name=""" & XMLEscape(drowCard("Field" & cnt.ToString.PadLeft(2, "0"c)).ToString) & """>" & XMLEscape(drItems("Field" & cnt.ToString.PadLeft(2, "0"c)).ToString) & "</Field" & cnt.ToString.PadLeft(2, "0"c) & ">")
                         builder.Append(vbCrLf)
                     Next
 

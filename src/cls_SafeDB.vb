@@ -361,7 +361,7 @@ Public Class cls_SafeDB
                     Return 0
                 End If
             Catch ex As SqlCeException
-                Return CType("", Integer)
+                Return 0
             Finally
                 If Not DRead Is Nothing Then
                     DRead.Dispose()
@@ -673,7 +673,7 @@ Public Class cls_SafeDB
         ' FILEOPERATION is True for the whole operation and is reset in Finally on every path.
         clsSettings.FILEOPERATION = True
         Try
-            cFileStream = New FileStream(Path, IO.FileMode.Open)
+            cFileStream = New FileStream(Path, IO.FileMode.Open, IO.FileAccess.Read)
             cReadBinary = New IO.BinaryReader(cFileStream)
             SQL = cnSQL.CreateCommand
             With SQL
@@ -827,9 +827,12 @@ Public Class cls_SafeDB
                     fs = New System.IO.FileStream(FilePath, FileMode.CreateNew)
                     bw = New BinaryWriter(fs)
 
-                    bw.Write(cdata)
-                    bw.Close()
-                    fs.Close()
+                    Try
+                        bw.Write(cdata)
+                    Finally
+                        bw.Close()
+                        fs.Close()
+                    End Try
 
                     ' The flag is set only after the file has been fully written and closed.
                     .CommandText = "UPDATE FileStore SET TimeStamp = GETDATE(), CheckOut = 1 WHERE ID = " & ID.ToString
@@ -855,7 +858,7 @@ Public Class cls_SafeDB
         End Try
     End Function
     Public Function FileCheckIn(ByVal ID As Integer) As Boolean
-        Dim SQL As New SqlCeCommand
+        Dim SQL As SqlCeCommand
         Dim DRead As SqlCeDataReader
         Dim cdata() As Byte
 
@@ -889,7 +892,7 @@ Public Class cls_SafeDB
                 DRead.Close()
                 Return True
             End With
-        Catch ex As SqlCeException
+        Catch ex As Exception
             LogError(ex, Me.ToString & ".FileCheckIn")
             Return False
         Finally

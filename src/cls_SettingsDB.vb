@@ -75,8 +75,10 @@ Public Class cls_SettingsDB
         Catch ex As Exception
             Return False
         Finally
-            drSQL.Dispose()
-            drSQL = Nothing
+            If Not drSQL Is Nothing Then
+                drSQL.Dispose()
+                drSQL = Nothing
+            End If
             cmdSQL.Dispose()
             cmdSQL = Nothing
         End Try
@@ -425,7 +427,7 @@ Public Class cls_SettingsDB
 
             Return True
 
-        Catch ex As SqlCeException
+        Catch ex As Exception
             If IsNothing(drSQL) = False Then drSQL.Close()
             If IsNothing(cnTrans) = False Then cnTrans.Rollback()
             modMain.LogError(ex, ToString() & ".SafeEdit")
@@ -458,6 +460,7 @@ Public Class cls_SettingsDB
         cmdSQL = New SqlCeCommand()
         cmdSQL.CommandType = CommandType.Text
         cmdSQL.Connection = cnSQL
+        cmdSQL.Transaction = cnTrans
         cmdSQL.CommandText = "DELETE FROM Safes WHERE ID = " & ID
 
         Try
@@ -555,6 +558,7 @@ Public Class cls_SettingsDB
                 strReturn = drSQL.GetString(1).ToString
                 intActive = drSQL.GetSqlInt32(0).Value
             Loop
+            drSQL.Close()
             'Set default safe---------------------------------------------------------------
             If strReturn = "" Then
                 cmdSQL.CommandText = "SELECT * FROM Safes ORDER BY Name ASC"
@@ -742,13 +746,13 @@ Public Class cls_SettingsDB
                 cmdSQL.CommandText = "UPDATE Safes SET Path = @Path, Encrypted = 0 WHERE ID = " & intID
             End If
             cmdSQL.Parameters.AddWithValue("@Path", strNewPath)
-            ' The original file is deleted before the registry row is updated, and the transaction
-            ' commits last.
-            File.Delete(strPath)
+            ' The registry row is updated and the transaction commits before the original file is
+            ' deleted.
             safeDB.Dispose()
             cmdSQL.ExecuteNonQuery()
             cmdSQL.Dispose()
             cnTrans.Commit()
+            File.Delete(strPath)
 
             Return True
         Catch ex As SqlCeException
@@ -966,20 +970,22 @@ Public Class cls_SettingsDB
     ''' is skipped, and errors are logged, not thrown.
     ''' </summary>
     Private Sub CardImportIcons(ByVal FileName As String)
+        Dim FileBase As Resco.IO.ZipArchive
         Try
             If System.IO.File.Exists(FileName & strExtensionZIP) Then
-                Dim FileBase As New Resco.IO.ZipArchive(FileName & strExtensionZIP, Resco.IO.ZipArchiveMode.Open, IO.FileShare.Read)
+                FileBase = New Resco.IO.ZipArchive(FileName & strExtensionZIP, Resco.IO.ZipArchiveMode.Open, IO.FileShare.Read)
                 FileBase.Extract("\", strAppPath & "\icons\", Nothing)
                 FileBase.Close()
             End If
         Catch ex As Exception
+            If Not FileBase Is Nothing Then FileBase.Close()
             modMain.LogError(ex, ToString() & ".CardImportIcons")
         End Try
     End Sub
 
     Private Sub CardExportIcons(ByVal FileName As String)
+        Dim FileBase As Resco.IO.ZipArchive
         Try
-            Dim FileBase As Resco.IO.ZipArchive
             If System.IO.File.Exists(FileName & strExtensionZIP) Then
                 ' An existing archive is opened and added to rather than replaced.
                 FileBase = New Resco.IO.ZipArchive(FileName & strExtensionZIP, Resco.IO.ZipArchiveMode.Open, IO.FileShare.ReadWrite)
@@ -989,6 +995,7 @@ Public Class cls_SettingsDB
             FileBase.Add(strAppPath & "\icons\", "\", True, Nothing)
             FileBase.Close()
         Catch ex As Exception
+            If Not FileBase Is Nothing Then FileBase.Close()
             modMain.LogError(ex, ToString() & ".CardExportIcons")
         End Try
     End Sub

@@ -98,6 +98,13 @@ Public Class FileTests
                        End Sub)
             Assert.Equal(baChanged, File.ReadAllBytes(strFile))
             Assert.Equal(0, modMain.clsSafe.FileCount)
+
+            ' A check-in whose copy on disk is gone is refused.
+            Assert.True(modMain.clsSafe.FileAddFile("t5copy", "", strFile, True))
+            Dim iID As Integer = CInt(modMain.clsSafe.FileList().Rows(0)("ID"))
+            Assert.True(modMain.clsSafe.FileCheckOut(iID))
+            File.Delete(strFile)
+            Assert.False(modMain.clsSafe.FileCheckIn(iID))
         Finally
             TestEnv.StopProgram(strDir)
         End Try

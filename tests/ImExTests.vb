@@ -45,22 +45,24 @@ Public Class ImExTests
         Dim strBase As String = "\My Documents\" & strName
         Try
             TestEnv.OpenNewSafe(strDir, "t5ex", "")
-            Assert.True(modMain.clsSafe.CategoryAdd("Web", "sites", ""))
+            Assert.True(modMain.clsSafe.CategoryAdd("Web", "sites & <mail>", ""))
             Dim strCard As String = modMain.clsSettings.CardsGetList().Rows(0)("Name").ToString
             Dim iCat As Integer = CInt(modMain.clsSafe.CategoryList().Rows(0)("ID"))
-            Assert.True(modMain.clsSafe.ItemAdd(iCat, strCard, New String() {"Mail", "t5user", "pa55word"}))
+            Assert.True(modMain.clsSafe.ItemAdd(iCat, strCard, New String() {"Mail", "t5user", "pa55<&>word"}))
 
             RunImEx(1, 0, strName, "")
-            Dim strXML As String = File.ReadAllText(strBase & ".xml")
-            Assert.Contains("<Name>Web</Name>", strXML)
-            Assert.Contains(">t5user</Field01>", strXML)
-            Assert.Contains(">pa55word</Field02>", strXML)
+            Dim xmlExport As New Xml.XmlDocument
+            xmlExport.Load(strBase & ".xml")
+            Assert.Equal("Web", xmlExport.SelectSingleNode("//Category/Name").InnerText)
+            Assert.Equal("sites & <mail>", xmlExport.SelectSingleNode("//Category/Description").InnerText)
+            Assert.Equal("t5user", xmlExport.SelectSingleNode("//Record/Field01").InnerText)
+            Assert.Equal("pa55<&>word", xmlExport.SelectSingleNode("//Record/Field02").InnerText)
 
             RunImEx(1, 1, strName, "")
             Dim strText As String = File.ReadAllText(strBase & ".txt")
             Assert.Contains(vbTab & "Web" & vbCrLf, strText)
             Assert.Contains(vbTab & "t5user" & vbCrLf, strText)
-            Assert.Contains(vbTab & "pa55word" & vbCrLf, strText)
+            Assert.Contains(vbTab & "pa55<&>word" & vbCrLf, strText)
         Finally
             File.Delete(strBase & ".xml")
             File.Delete(strBase & ".txt")

@@ -164,6 +164,12 @@ Public Class SafeScreenTests
             modMain.clsSafe = New cls_SafeDB(strPath, iID)
             Assert.True(modMain.clsSafe.SafeOpen())
             Assert.Equal(1, modMain.clsSafe.CategoryList().Rows.Count)
+
+            ' A move onto an existing file is refused and the safe stays where it is.
+            File.WriteAllText(strDir & "\Taken.mcu", "")
+            Assert.False(modMain.clsSettings.SafeEdit(iID, "Taken", strDir & "\Taken.mcu"))
+            Assert.Equal(strName, modMain.clsSettings.SafeGetActive(strPath))
+            Assert.Equal(strNewFile, strPath)
         Finally
             TestEnv.StopProgram(strDir)
             DeleteFiles(strNewFile)

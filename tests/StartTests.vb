@@ -18,10 +18,17 @@ Public Class StartTests
             modMain.clsSettings.Dispose()
 
             ' Second start: the database is there, FirstRun leaves it alone and it opens as it was.
-            Assert.False(New cls_FirstRun(modMain.strConfigPath).FirstRun())
+            Dim clsFR As New cls_FirstRun(modMain.strConfigPath)
+            Assert.False(clsFR.FirstRun())
+            clsFR.Dispose()
             modMain.clsSettings = New cls_SettingsDB(modMain.strConfigPath)
             Assert.True(modMain.clsSettings.LoadSettings())
             Assert.Equal(1, modMain.clsSettings.CardsGetList().Rows.Count)
+
+            ' A settings database without its tables does not load.
+            Dim strEmpty As String = "Data Source=" & strDir & "\Empty.sdf;password=DB_PASSWORD_PLACEHOLDER;encrypt database=TRUE"
+            Call New System.Data.SqlServerCe.SqlCeEngine(strEmpty).CreateDatabase()
+            Assert.False(New cls_SettingsDB(strDir & "\Empty.sdf").LoadSettings())
         Finally
             TestEnv.StopProgram(strDir)
         End Try
