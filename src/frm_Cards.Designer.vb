@@ -9,6 +9,8 @@ Partial Class frm_Cards
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
 
+        RemoveHandler Locked, AddressOf LockScreen
+        RemoveHandler UnLocked, AddressOf UnlockScreen
         MyBase.Dispose(disposing)
     End Sub
 	Friend WithEvents pnlCaption As System.Windows.Forms.Panel

@@ -24,6 +24,8 @@ Partial Public Class frm_Category
 
     'Das Formular überschreibt den Löschvorgang der Basisklasse und reinigt die Komponentenliste.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        RemoveHandler Locked, AddressOf LockScreen
+        RemoveHandler UnLocked, AddressOf UnlockScreen
         MyBase.Dispose(disposing)
     End Sub
 

@@ -2,6 +2,8 @@ Partial Public Class frm_Choice
     Inherits System.Windows.Forms.Form
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        RemoveHandler Locked, AddressOf LockScreen
+        RemoveHandler UnLocked, AddressOf UnlockScreen
         MyBase.Dispose(disposing)
     End Sub
 

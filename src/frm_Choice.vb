@@ -372,9 +372,10 @@ Partial Public Class frm_Choice
                     rowT.Item(5) = drw.Item("Type")
                     Me.ladvChoice.DataRows.Add(rowT)
                 Next
-                ' A new player replaces the previous one on every reload of the file list. Only
-                ' this mode creates it, so the other modes leave plrWave as Nothing.
-                plrWave = New Player
+                ' The player is made on the first load of the file list and kept on reloads, so a
+                ' voice note still playing can be stopped. Only this mode creates it, so the other
+                ' modes leave plrWave as Nothing.
+                If plrWave Is Nothing Then plrWave = New Player
             'Category
             Case CHOICETYPE.Category
                 Dim drw As DataRow

@@ -191,10 +191,10 @@ Partial Public Class frm_DBAdd
         ' The protected extension is tested first; Replace strips "." plus the extension to give
         ' the database name, so a file Work with the protected extension yields DB Work and Safe
         ' True.
-        If InStr(dtvDBAdd.Items("dtvcbxFile").Text, strExtensionDatabaseSafe) <> 0 Then
+        If dtvDBAdd.Items("dtvcbxFile").Text.EndsWith("." & strExtensionDatabaseSafe) Then
             DB = dtvDBAdd.Items("dtvcbxFile").Text.Replace("." & strExtensionDatabaseSafe, "")
             Safe = True
-        ElseIf InStr(dtvDBAdd.Items("dtvcbxFile").Text, strExtensionDatabaseUnSafe) <> 0 Then
+        ElseIf dtvDBAdd.Items("dtvcbxFile").Text.EndsWith("." & strExtensionDatabaseUnSafe) Then
             DB = dtvDBAdd.Items("dtvcbxFile").Text.Replace("." & strExtensionDatabaseUnSafe, "")
             Safe = False
         Else

@@ -3,6 +3,7 @@ Partial Class frm_Help
 
     'Das Formular überschreibt den Löschvorgang der Basisklasse, um Komponenten zu bereinigen.
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        RemoveHandler Locked, AddressOf LockScreen
         MyBase.Dispose(disposing)
     End Sub
 

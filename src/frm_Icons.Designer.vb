@@ -3,6 +3,8 @@ Partial Class frm_Icons
 
     'Das Formular überschreibt den Löschvorgang der Basisklasse, um Komponenten zu bereinigen.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        RemoveHandler Locked, AddressOf LockScreen
+        RemoveHandler UnLocked, AddressOf UnlockScreen
         MyBase.Dispose(disposing)
     End Sub
 

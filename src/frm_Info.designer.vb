@@ -4,6 +4,8 @@ Partial Class frm_Info
     'Das Formular überschreibt den Löschvorgang der Basisklasse, um Komponenten zu bereinigen.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
 
+        RemoveHandler myCodes.Locked, AddressOf Me.LockScreen
+        RemoveHandler myCodes.UnLocked, AddressOf Me.UnlockScreen
         MyBase.Dispose(disposing)
 
     End Sub

@@ -477,10 +477,10 @@ Public Class frm_Item
 
     Private Sub mitPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mitPaste.Click
         If CType(dtvItem.SelectedItem, Resco.Controls.ItemTextBox).SelectionLength > 0 Then
-            ' With a selection, clipboard text goes in at the selection start and the selected
-            ' text stays: "abc" with "b" selected and "X" on the clipboard becomes "aXbc". Without
-            ' a selection, the text is appended at the end, not at the caret.
-            dtvItem.SelectedItem.Text = dtvItem.SelectedItem.Text.Insert(CType(dtvItem.SelectedItem, Resco.Controls.ItemTextBox).SelectionStart, OpenNETCF.Windows.Forms.Clipboard.GetClipboardText())
+            ' With a selection, clipboard text replaces the selected text: "abc" with "b" selected
+            ' and "X" on the clipboard becomes "aXc". Without a selection, the text is appended at
+            ' the end, not at the caret.
+            CType(dtvItem.SelectedItem, Resco.Controls.ItemTextBox).SelectedText = OpenNETCF.Windows.Forms.Clipboard.GetClipboardText()
         Else
             dtvItem.SelectedItem.Text = dtvItem.SelectedItem.Text & OpenNETCF.Windows.Forms.Clipboard.GetClipboardText()
         End If
@@ -577,7 +577,7 @@ Public Class frm_Item
                     Try
                         If OpenNETCF.Windows.Forms.Clipboard.GetClipboardText <> "" Then
                             If CType(dtvItem.SelectedItem, Resco.Controls.ItemTextBox).SelectionLength > 0 Then
-                                dtvItem.SelectedItem.Text = dtvItem.SelectedItem.Text.Insert(CType(dtvItem.SelectedItem, Resco.Controls.ItemTextBox).SelectionStart, OpenNETCF.Windows.Forms.Clipboard.GetClipboardText())
+                                CType(dtvItem.SelectedItem, Resco.Controls.ItemTextBox).SelectedText = OpenNETCF.Windows.Forms.Clipboard.GetClipboardText()
                             Else
                                 dtvItem.SelectedItem.Text = dtvItem.SelectedItem.Text & OpenNETCF.Windows.Forms.Clipboard.GetClipboardText()
                             End If

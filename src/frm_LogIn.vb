@@ -607,6 +607,7 @@ Partial Public Class frm_LogIn
    Private Sub cmdLogIn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdLogIn.Click
       Dim boolTrySilent As Boolean = True
 
+      If Not clsSafe Is Nothing Then clsSafe.Dispose()
       clsSafe = New cls_SafeDB(Me.strPathActiveDB, Me.iSafeActiveDB)
 
       Select Case Me.bSafeActiveDB
@@ -614,8 +615,8 @@ Partial Public Class frm_LogIn
             If Not clsSafe.SafeOpen Then
                MessageBox.Show(intLT.getMessage("msgErr_TryAgain"), intLT.getMessage("msgCapt_Error"), _
                      MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
-               ' Exits without disposing clsSafe; frm_LogIn_Closing disposes it later if it is
-               ' still set.
+               ' Exits without disposing clsSafe; the next login click or frm_LogIn_Closing
+               ' disposes it if it is still set.
                Exit Sub
             Else
                System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -669,7 +670,7 @@ Partial Public Class frm_LogIn
       End Select
 
       ' Reached after a finished main-form session, or when LockCount(False) returned True. Paths
-      ' that exit earlier leave clsSafe for frm_LogIn_Closing.
+      ' that exit earlier leave clsSafe for the next login click or frm_LogIn_Closing.
       clsSafe.Dispose()
       clsSafe = Nothing
 

@@ -928,7 +928,7 @@ Public Class frm_Main
         If Not objItem.Item("Card") = "" Then
             objCard = clsSettings.CardsGetCard(objItem.Item("Card"))
         Else
-            objCard = clsSettings.CardsGetCard(objItem.Item(intLT.getMessage("lblStandard")))
+            objCard = clsSettings.CardsGetCard(intLT.getMessage("lblStandard"))
         End If
 
         Dim iInsert As Integer = 1
@@ -1009,7 +1009,7 @@ Public Class frm_Main
         If Not objItem.Item("Card") = "" Then
             objCard = clsSettings.CardsGetCard(objItem.Item("Card"))
         Else
-            objCard = clsSettings.CardsGetCard(objItem.Item(intLT.getMessage("lblStandard")))
+            objCard = clsSettings.CardsGetCard(intLT.getMessage("lblStandard"))
         End If
 
         frmDetails = New frm_Details(objItem, objCard)

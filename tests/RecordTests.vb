@@ -386,6 +386,34 @@ Public Class RecordTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MainList_RecordWithoutCard_ExpandsAndShowsDetailsOnTheStandardCard()
+        Dim strDir As String = TestEnv.StartProgram()
+        Dim frmMain As frm_Main = Nothing
+        Try
+            Dim iWeb As Integer = NewSafeWithCategory(strDir)
+            Assert.True(modMain.clsSafe.ItemAdd(iWeb, "", New String() {"Mail", "me"}))
+            frmMain = ShowMain()
+            Dim lstValues As New List(Of String)
+            TestEnv.OnDialog(Sub(frm)
+                                 Dim lst As Resco.Controls.AdvancedList = CType(frm, frm_Details).ladvDetails
+                                 For i As Integer = 0 To lst.DataRows.Count - 1
+                                     lstValues.Add(lst.DataRows(i).Template.Name & "=" & CStr(lst.DataRows(i)(1)))
+                                 Next
+                                 TapCell(lst, -2, 0)
+                             End Sub)
+            TapCell(frmMain.ladvMain, 0, 4)
+            ' Every field of the standard card (20), filled or not.
+            Assert.Equal(20, lstValues.Count)
+            Assert.Equal(New String() {"StandardRow=Mail", "StandardRow=me", "StandardRow="}, lstValues.GetRange(0, 3).ToArray)
+            TapCell(frmMain.ladvMain, 0, 1)
+            Assert.Equal("HeaderOpen", frmMain.ladvMain.DataRows(0).Template.Name)
+        Finally
+            If Not frmMain Is Nothing Then frmMain.Dispose()
+            TestEnv.StopProgram(strDir)
+        End Try
+    End Sub
+
 #End Region
 
 #Region "New record"
@@ -419,6 +447,17 @@ Public Class RecordTests
                                  CtrlKey(dtv, Keys.C)
                                  dtv.Items("dtvtxtField01").SetFocus()
                                  CtrlKey(dtv, Keys.V)
+                                 ' Ctrl+V and the menu's Paste replace a selection: "http://" becomes "sftp://".
+                                 Dim txtSite As Resco.Controls.ItemTextBox = CType(dtv.Items("dtvtxtField03"), Resco.Controls.ItemTextBox)
+                                 txtSite.SetFocus()
+                                 Clipboard.SetText("ftp")
+                                 txtSite.SelectionStart = 0
+                                 txtSite.SelectionLength = 4
+                                 CtrlKey(dtv, Keys.V)
+                                 Clipboard.SetText("sftp")
+                                 txtSite.SelectionStart = 0
+                                 txtSite.SelectionLength = 3
+                                 CType(frm, frm_Item).mitPaste.PerformClick()
                                  ' The password generator of the context menu fills the password field.
                                  dtv.Items("dtvtxtField02").SetFocus()
                                  TestEnv.OnDialog(Sub(gen)
@@ -438,7 +477,7 @@ Public Class RecordTests
             Assert.Equal("Bank12345", drItem("Field00"))
             Assert.Equal("Bank12345", drItem("Field01"))
             Assert.Equal(strGenerated, drItem("Field02"))
-            Assert.Equal("http://", drItem("Field03"))
+            Assert.Equal("sftp://", drItem("Field03"))
             Assert.Equal("Login", drItem("Card"))
             Assert.Equal(1, frmMain.ladvMain.DataRows.Count)
         Finally
