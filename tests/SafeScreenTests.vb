@@ -166,8 +166,9 @@ Public Class SafeScreenTests
             Assert.Equal(1, modMain.clsSafe.CategoryList().Rows.Count)
 
             ' A move onto an existing file is refused and the safe stays where it is.
-            File.WriteAllText(strDir & "\Taken.mcu", "")
-            Assert.False(modMain.clsSettings.SafeEdit(iID, "Taken", strDir & "\Taken.mcu"))
+            Dim strTaken As String = strDir & "\Taken." & modMain.strExtensionDatabaseUnSafe
+            File.WriteAllText(strTaken, "")
+            Assert.False(modMain.clsSettings.SafeEdit(iID, "Taken", strTaken))
             Assert.Equal(strName, modMain.clsSettings.SafeGetActive(strPath))
             Assert.Equal(strNewFile, strPath)
         Finally
