@@ -117,15 +117,15 @@ Public Class frm_CardImEx
         ' Buttons are told apart by image index: 5 cancels, 6 confirms, 0 opens help and 2 locks.
         ' Setting DialogResult closes the dialog and raises Closing, where the real work happens.
         Select Case e.Button.ImageIndex
-            Case 5
+            Case TBARITEM.CANCEL
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
-            Case 6
+            Case TBARITEM.OK
                 Me.DialogResult = Windows.Forms.DialogResult.OK
-            Case 0
+            Case TBARITEM.HELP
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 If Not clsSafe Is Nothing Then
-                    ' The help list includes the lock button entry and uses the HELP_TB_1 toolbar
+                    ' The help list includes the lock button entry and uses the TBARTYPE.CANCELOKHELPLOCK toolbar
                     ' only when clsSafe reports SAFE; otherwise the lock entry is left out.
                     If clsSafe.SAFE Then
                         ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELPLOCK, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp", "Help_cmdLock"}, False, False)
@@ -140,7 +140,7 @@ Public Class frm_CardImEx
                 ' in the toolbar's button collection. That position is separate from the image
                 ' index tested above.
                 tbarMain.Buttons(2).Pushed = False
-            Case 2
+            Case TBARITEM.LOCK
                 Lock()
         End Select
     End Sub

@@ -136,17 +136,17 @@ Public Class frm_Category
         ' Buttons are told apart by their image index, not by their position.
         Select Case e.Button.ImageIndex
 #Region " VERLASSEN "
-            Case 5 'Verlassen
+            Case TBARITEM.CANCEL 'Verlassen
                 Me.DialogResult = DialogResult.Cancel
 
 #End Region
 #Region " OK "
-            Case 6 'OK
+            Case TBARITEM.OK 'OK
                 Me.DialogResult = DialogResult.OK
 #End Region
 
 #Region " HILFE "
-            Case 0 'Hilfe
+            Case TBARITEM.HELP 'Hilfe
                 Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
 
@@ -174,7 +174,7 @@ Public Class frm_Category
 
 
 #Region " LOCK "
-            Case 2 'Lock
+            Case TBARITEM.LOCK 'Lock
                 Lock()
 #End Region
 

@@ -164,9 +164,9 @@ Partial Public Class frm_Choice
         ' Buttons are told apart by ImageIndex, not by their position: 3 is Back, 4 is OK, 0 is
         ' Help and 2 is Lock.
         Select Case e.Button.ImageIndex
-            Case 3 'Back
+            Case TBARITEM.BACK
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
-            Case 4 'OK
+            Case TBARITEM.ADD
                 Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 Select Case Choice
                     Case CHOICETYPE.Database
@@ -215,7 +215,7 @@ Partial Public Class frm_Choice
                         If frmCategory.ShowDialog() = Windows.Forms.DialogResult.OK Then LoadData()
                         frmCategory.Dispose()
                 End Select
-            Case 0
+            Case TBARITEM.HELP
                 Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 If Not (clsSafe Is Nothing) Then
@@ -261,7 +261,7 @@ Partial Public Class frm_Choice
                 ' This addresses the button by its position in the collection, whereas the cases
                 ' above match on image index.
                 tbarMain.Buttons(2).Pushed = False
-            Case 2 'Lock
+            Case TBARITEM.LOCK
                 Lock()
         End Select
         Windows.Forms.Cursor.Current = Cursors.Default

@@ -80,11 +80,11 @@ Partial Public Class frm_DBAdd
         ' help; setting DialogResult ends the modal dialog and leads into frm_DBAdd_Closing, where
         ' the real work happens.
         Select Case e.Button.ImageIndex
-            Case 5
+            Case TBARITEM.CANCEL
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
-            Case 6
+            Case TBARITEM.OK
                 Me.DialogResult = Windows.Forms.DialogResult.OK
-            Case 0
+            Case TBARITEM.HELP
                 Cursor.Current = Cursors.WaitCursor
                 Call SoundHint(SOUNDTYPE.MENUOPEN)
 

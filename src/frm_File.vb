@@ -244,15 +244,15 @@ Public Class frm_File
         Select Case e.Button.ImageIndex
             ' Setting DialogResult closes the modal form and runs frm_File_Closing, where the data
             ' is checked and saved; Cancel skips all checks there.
-            Case 5
+            Case TBARITEM.CANCEL
                 ' CANCEL
                 DialogResult = Windows.Forms.DialogResult.Cancel
 
-            Case 6
+            Case TBARITEM.OK
                 ' OK
                 DialogResult = Windows.Forms.DialogResult.OK
 
-            Case 0
+            Case TBARITEM.HELP
                 ' HELP
                 Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
@@ -290,7 +290,7 @@ Public Class frm_File
                 tbarMain.Buttons(2).Pushed = False
 
             ' Lock is expected to raise Locked, which LockScreen answers by hiding the panel.
-            Case 2
+            Case TBARITEM.LOCK
                 ' LOCK
                 Lock()
 

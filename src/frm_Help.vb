@@ -130,10 +130,9 @@ Public Class frm_Help
         '
         If Not Me.bEnableButtons Then
             For insZ = 0 To Me.tbarMain.Buttons.Count - 1
-                ' Image index 0 marks the Close button, the same value tbarMain_ButtonClick
-                ' handles as case 0. When EnableButtons is True, the buttons keep the state
-                ' FillToolBar gave them.
-                If Me.tbarMain.Buttons.Item(insZ).ImageIndex = 0 Then
+                ' The help button is the Close button, as in tbarMain_ButtonClick. When
+                ' EnableButtons is True, the buttons keep the state FillToolBar gave them.
+                If Me.tbarMain.Buttons.Item(insZ).ImageIndex = TBARITEM.HELP Then
                     Me.tbarMain.Buttons.Item(insZ).Enabled = True
                     Me.tbarMain.Buttons.Item(insZ).Pushed = True
                 Else
@@ -277,14 +276,14 @@ Public Class frm_Help
 
         Select Case e.Button.ImageIndex
 
-            Case 0  ' Close
+            Case TBARITEM.HELP  ' Close
                 Me.DialogResult = Windows.Forms.DialogResult.OK
 
-            Case 5  ' Lock
+            Case TBARITEM.CANCEL
 
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
 
-            Case 6  ' Keys
+            Case TBARITEM.OK
 
                 Me.DialogResult = Windows.Forms.DialogResult.OK
 

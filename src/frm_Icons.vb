@@ -124,9 +124,9 @@ Public Class frm_Icons : Inherits System.Windows.Forms.Form
         ' Buttons are told apart by ImageIndex rather than position: 3 accepts, 0 shows help, and
         ' 2 locks the screen.
         Select Case e.Button.ImageIndex
-            Case 3
+            Case TBARITEM.BACK
                 Me.DialogResult = DialogResult.OK
-            Case 0
+            Case TBARITEM.HELP
                 Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 ' The help for the lock button is only listed when clsSafe.SAFE is set.
@@ -147,7 +147,7 @@ Public Class frm_Icons : Inherits System.Windows.Forms.Form
 
                 ' This clears the pushed state of the button at position 1.
                 tbarMain.Buttons(1).Pushed = False
-            Case 2
+            Case TBARITEM.LOCK
                 Lock()
         End Select
 

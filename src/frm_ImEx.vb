@@ -111,8 +111,8 @@ Public Class frm_ImEx
 
 #Region "ToolBar & Menus"
     Private Sub tbarMain_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbarMain.ButtonClick
-        ' Buttons are told apart by their image index, which FillToolBar is expected to set to the
-        ' ENUMTBARITEM values.
+        ' Buttons are told apart by their image index, which FillToolBar sets to the TBARITEM
+        ' values.
         Select Case e.Button.ImageIndex()
             Case TBARITEM.CANCEL
                 ' Setting DialogResult closes the modal form. The Closing handler then decides

@@ -223,15 +223,13 @@ Public Class frm_Info
         ' Buttons are told apart by image index, not position: 6 OK, 3 or 5 Cancel, 0 Help, 2
         ' Lock; setting DialogResult closes the dialog and so runs Closing.
         Select Case e.Button.ImageIndex
-            Case 6      'OK
+            Case TBARITEM.OK
                 Me.DialogResult = DialogResult.OK
-            Case 3, 5   'Cancel
+            Case TBARITEM.BACK, TBARITEM.CANCEL
                 Me.DialogResult = DialogResult.Cancel
             ' Afterwards the help button is unpushed by its position, Buttons(2), which is
             ' separate from the image indexes used here.
-            Case 0      'Help
-                Dim l_Menu As MainMenu
-                Dim l_LogIn As frm_LogIn
+            Case TBARITEM.HELP
                 Cursor.Current = Cursors.WaitCursor
                 'Play Sound
                 SoundHint(SOUNDTYPE.MENUOPEN)
@@ -240,23 +238,17 @@ Public Class frm_Info
                     ' With SAFE set, help lists six topics including the lock button and is passed
                     ' 8; otherwise it lists five topics and is passed 9.
                     If clsSafe.SAFE Then
-                        l_Menu = Nothing
-                        l_LogIn = frmLogIn
-                        ShowHelp(l_Menu, l_LogIn.limgSmall, 8, "lblHelpCaption", New String() {"Help_Info1", "Help_Info2", "Help_Info3", "Help_cmdCancel", "Help_cmdHelp", "Help_cmdLock"}, False, False)
+                        ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELPLOCK, "lblHelpCaption", New String() {"Help_Info1", "Help_Info2", "Help_Info3", "Help_cmdCancel", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                     Else
-                        l_Menu = Nothing
-                        l_LogIn = frmLogIn
-                        ShowHelp(l_Menu, l_LogIn.limgSmall, 9, "lblHelpCaption", New String() {"Help_Info1", "Help_Info2", "Help_Info3", "Help_cmdCancel", "Help_cmdHelp"}, False, False)
+                        ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELP, "lblHelpCaption", New String() {"Help_Info1", "Help_Info2", "Help_Info3", "Help_cmdCancel", "Help_cmdHelp"}, False, False)
                     End If
                 Else
-                    l_Menu = Nothing
-                    l_LogIn = frmLogIn
-                    myCodes.ShowHelp(l_Menu, l_LogIn.limgSmall, 9, "lblHelpCaption", New String() {"Help_Info1", "Help_Info2", "Help_Info3", "Help_cmdCancel", "Help_cmdHelp"}, False, False)
+                    myCodes.ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELP, "lblHelpCaption", New String() {"Help_Info1", "Help_Info2", "Help_Info3", "Help_cmdCancel", "Help_cmdHelp"}, False, False)
                 End If
                 'help shown > unpush help button
                 Me.tbarMain.Buttons(2).Pushed = False
             ' Any image index not listed here falls through the Select without action.
-            Case 2      'Lock
+            Case TBARITEM.LOCK
                 Lock()
         End Select
     End Sub

@@ -333,11 +333,11 @@ Public Class frm_Item
         ' Buttons are told apart by image index, not by position. Setting DialogResult closes the
         ' modal form and runs frm_Item_Closing.
         Select Case e.Button.ImageIndex
-            Case 5
+            Case TBARITEM.CANCEL
                 Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
-            Case 6
+            Case TBARITEM.OK
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
-            Case 0
+            Case TBARITEM.HELP
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
 
@@ -350,7 +350,7 @@ Public Class frm_Item
 
                 tbarMain.Buttons.Item(2).Pushed = False
 
-            Case 2
+            Case TBARITEM.LOCK
                 modMain.Lock()
         End Select
     End Sub

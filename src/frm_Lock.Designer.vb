@@ -43,21 +43,21 @@ Partial Class frm_Lock
         'dtvlblIntro
         ' 
         dtvlblIntro.Height = 0
-        dtvlblIntro.ItemBorder = CType(0, Resco.Controls.ItemBorder)
+        dtvlblIntro.ItemBorder = Resco.Controls.ItemBorder.None
         dtvlblIntro.Label = "dtvlblIntro"
         dtvlblIntro.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left
         dtvlblIntro.LabelFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvlblIntro.LabelHeight = 64
         dtvlblIntro.MultiLine = True
         dtvlblIntro.Name = "dtvlblIntro"
-        dtvlblIntro.Style = CType(1, Resco.Controls.RescoItemStyle)
+        dtvlblIntro.Style = Resco.Controls.RescoItemStyle.Line
         dtvlblIntro.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvlblIntro.WordWrap = True
         ' 
         'ItmBrd1
         ' 
         ItmBrd1.Height = 12
-        ItmBrd1.ItemBorder = CType(0, Resco.Controls.ItemBorder)
+        ItmBrd1.ItemBorder = Resco.Controls.ItemBorder.None
         ' 
         'dtvtxtPassword
         ' 
@@ -88,7 +88,7 @@ Partial Class frm_Lock
         Me.cmdLogIn.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
         Me.cmdLogIn.Enabled = False
         Me.cmdLogIn.Font = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
-        Me.cmdLogIn.ImageAlign = CType(32, OpenNETCF.Drawing.ContentAlignment)
+        Me.cmdLogIn.ImageAlign = OpenNETCF.Drawing.ContentAlignment.MiddleCenter
         Me.cmdLogIn.Location = New System.Drawing.Point(122, 136)
         Me.cmdLogIn.Size = New System.Drawing.Size(112, 24)
         Me.cmdLogIn.Text = "cmdLogIn"

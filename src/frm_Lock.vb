@@ -71,13 +71,13 @@ Public Class frm_Lock
         Select Case e.Button.ImageIndex
             ' Setting DialogResult closes the modal form and raises frm_Lock_Closing, where the
             ' password is actually checked.
-            Case 5 ' Cancel Button
+            Case TBARITEM.CANCEL ' Cancel Button
                 ' - Close without OK
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
-            Case 6 ' OK Button
+            Case TBARITEM.OK ' OK Button
                 ' - Close with OK
                 Me.DialogResult = Windows.Forms.DialogResult.OK
-            Case 0 ' Help Button
+            Case TBARITEM.HELP ' Help Button
                 ' - Open Helptext
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)

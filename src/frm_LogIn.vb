@@ -502,7 +502,7 @@ Partial Public Class frm_LogIn
       ' Only the button with image index 0 (help) is handled. ShowHelp gets New String(6), which
       ' holds 7 page keys.
       Select Case e.Button.ImageIndex
-         Case 0
+         Case TBARITEM.HELP
 
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
             SoundHint(SOUNDTYPE.MENUOPEN)

@@ -67,10 +67,10 @@ Public Class frm_Main
         cmdRecord.Image = frmLogIn.limgSmall.Images(18)
         cmdFile.Image = limgLarge.Images(12)
         ' Setze den Layout direkt
-        cmdCategory.ImageAlign = 16
-        cmdCategory.TextAlign = 32
-        cmdRecord.ImageAlign = 32
-        cmdFile.ImageAlign = 32
+        cmdCategory.ImageAlign = OpenNETCF.Drawing.ContentAlignment.MiddleLeft
+        cmdCategory.TextAlign = OpenNETCF.Drawing.ContentAlignment.MiddleCenter
+        cmdRecord.ImageAlign = OpenNETCF.Drawing.ContentAlignment.MiddleCenter
+        cmdFile.ImageAlign = OpenNETCF.Drawing.ContentAlignment.MiddleCenter
 
         DirectCast(ladvMain.Templates(0).CellTemplates(0), Resco.Controls.ImageCell).ImageList = frmLogIn.limgSmall
         DirectCast(ladvMain.Templates(0).CellTemplates(2), Resco.Controls.ImageCell).ImageList = frmLogIn.limgSmall
@@ -615,7 +615,7 @@ Public Class frm_Main
     Private Sub tbarMain_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbarMain.ButtonClick
         Select Case e.Button.ImageIndex
 
-            Case 0 ' Hilfe
+            Case TBARITEM.HELP ' Hilfe
                 Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 ' The lock help page is added only when the lock button is shown.
@@ -636,11 +636,11 @@ Public Class frm_Main
                 tbarMain.Buttons(0).Pushed = False
 
 
-            Case 1 ' Beenden
+            Case TBARITEM.EXIT ' Beenden
                 DialogResult = System.Windows.Forms.DialogResult.OK
 
 
-            Case 2 ' Sperren
+            Case TBARITEM.LOCK ' Sperren
                 Lock()
 
         End Select

@@ -36,7 +36,7 @@ Partial Public Class frm_PWGen
         ' The digit list starts at 3, so index 13 selects "16" (3 + 13) as the default length.
         CType(dtvPWGen.Items("dtvcbxDigits"), Resco.Controls.ItemComboBox).SelectedIndex = 13
         ' Index 6 is the seventh type entry added in LoadText, the mixed-case alphanumeric set.
-        CType(dtvPWGen.Items("dtvcbxType"), Resco.Controls.ItemComboBox).SelectedIndex = 6
+        CType(dtvPWGen.Items("dtvcbxType"), Resco.Controls.ItemComboBox).SelectedIndex = int_pW_Helper.PWGENTYPE.AlphaNumMixed
         ' The password row stays hidden until a generation returns a non-empty string.
         dtvPWGen.Items("dtvlnkPassword").Visible = False
         System.Windows.Forms.Cursor.Current = Cursors.Default

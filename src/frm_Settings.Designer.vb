@@ -52,7 +52,7 @@ Partial Class frm_Settings
         Me.dtvSafeMode.ForeColor = System.Drawing.SystemColors.ControlText
         dtvSafeMode_lblSafeMode.Enabled = False
         dtvSafeMode_lblSafeMode.Height = 0
-        dtvSafeMode_lblSafeMode.ItemBorder = 0
+        dtvSafeMode_lblSafeMode.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSafeMode_lblSafeMode.Label = "dtvlblSafeMode"
         dtvSafeMode_lblSafeMode.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left
         dtvSafeMode_lblSafeMode.LabelFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
@@ -63,7 +63,7 @@ Partial Class frm_Settings
         dtvSafeMode_lblSafeMode.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvSafeMode_lblSafeMode.WordWrap = True
         dtvSafeMode_Delimiter01.Height = 4
-        dtvSafeMode_Delimiter01.ItemBorder = 0
+        dtvSafeMode_Delimiter01.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSafeMode_Delimiter01.Name = "Delimiter01"
         dtvSafeMode_txtPass.Label = "dtvtxtPass"
         dtvSafeMode_txtPass.LabelFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
@@ -89,7 +89,7 @@ Partial Class frm_Settings
         dtvSettings_chkSafeMode.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvSettings_chkSafeMode.ThreeState = False
         dtvSettings_Delimiter01.Height = 4
-        dtvSettings_Delimiter01.ItemBorder = 0
+        dtvSettings_Delimiter01.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSettings_Delimiter01.Name = "Delimiter01"
         dtvSettings_txtPass.Label = "dtvtxtPass"
         dtvSettings_txtPass.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left
@@ -99,7 +99,7 @@ Partial Class frm_Settings
         dtvSettings_txtPass.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         dtvSettings_txtPass.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvSettings_Delimiter02.Height = 4
-        dtvSettings_Delimiter02.ItemBorder = 0
+        dtvSettings_Delimiter02.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSettings_Delimiter02.Name = "Delimiter02"
         dtvSettings_txtPassRep.Label = "dtvtxtPassRep"
         dtvSettings_txtPassRep.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left
@@ -109,7 +109,7 @@ Partial Class frm_Settings
         dtvSettings_txtPassRep.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         dtvSettings_txtPassRep.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvSettings_Delimiter03.Height = 12
-        dtvSettings_Delimiter03.ItemBorder = 0
+        dtvSettings_Delimiter03.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSettings_cbxIdleTime.DropDownStyle = Resco.Controls.RescoComboBoxStyle.List
         dtvSettings_cbxIdleTime.Label = "dtvcbxIdleTime"
         dtvSettings_cbxIdleTime.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left
@@ -117,7 +117,7 @@ Partial Class frm_Settings
         dtvSettings_cbxIdleTime.Name = "dtvcbxIdleTime"
         dtvSettings_cbxIdleTime.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvSettings_Delimiter04.Height = 12
-        dtvSettings_Delimiter04.ItemBorder = 0
+        dtvSettings_Delimiter04.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSettings_cbxDefaultStorage.DropDownStyle = Resco.Controls.RescoComboBoxStyle.List
         dtvSettings_cbxDefaultStorage.Label = "dtvcbxDefaultStogare"
         dtvSettings_cbxDefaultStorage.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left
@@ -126,7 +126,7 @@ Partial Class frm_Settings
         dtvSettings_cbxDefaultStorage.StringData = New String(-1) {}
         dtvSettings_cbxDefaultStorage.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvSettings_Delimiter05.Height = 12
-        dtvSettings_Delimiter05.ItemBorder = 0
+        dtvSettings_Delimiter05.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSettings_chkEnableSound.Checked = True
         dtvSettings_chkEnableSound.Label = "dtvchkEnableSound"
         dtvSettings_chkEnableSound.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left
@@ -137,7 +137,7 @@ Partial Class frm_Settings
         dtvSettings_chkEnableSound.TextFont = New System.Drawing.Font("Tahoma", 9.0!, System.Drawing.FontStyle.Regular)
         dtvSettings_chkEnableSound.ThreeState = False
         dtvSettings_Delimiter06.Height = 12
-        dtvSettings_Delimiter06.ItemBorder = 0
+        dtvSettings_Delimiter06.ItemBorder = Resco.Controls.ItemBorder.None
         dtvSettings_cbxFontsize.DropDownStyle = Resco.Controls.RescoComboBoxStyle.List
         dtvSettings_cbxFontsize.Label = "dtvcbxFontsize"
         dtvSettings_cbxFontsize.LabelAlignment = System.Windows.Forms.HorizontalAlignment.Left

@@ -141,11 +141,11 @@ Public Class frm_Settings
         ' Buttons are told apart by ImageIndex, not by position. Setting DialogResult closes the
         ' modal form and raises Closing.
         Select Case e.Button.ImageIndex
-            Case 5
+            Case TBARITEM.CANCEL
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel
-            Case 6
+            Case TBARITEM.OK
                 Me.DialogResult = Windows.Forms.DialogResult.OK
-            Case 0
+            Case TBARITEM.HELP
                 Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 Dim frmLog As frm_LogIn = frmLogIn

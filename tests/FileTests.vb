@@ -131,7 +131,7 @@ Public Class FileTests
                                                 TestEnv.ClickToolBar(frmFile, TBARITEM.OK)
                                             End Sub)
                            TestEnv.ClickToolBar(frmList, TBARITEM.ADD)
-                           Assert.Equal(1, CInt(frmList.ladvChoice.DataRows(0).Item(5)))
+                           Assert.Equal(CInt(cls_SafeDB.FILETYPE.NOTE), CInt(frmList.ladvChoice.DataRows(0).Item(5)))
 
                            ' Shown again from the list.
                            TestEnv.OnDialog(Sub(frmSig)
