@@ -205,9 +205,9 @@ Public Class cls_FirstRun
 
             ' Builds the list Field00 to Field19 and then cuts the trailing ", ".
             strSQL = "INSERT INTO Cards (Name, Icon, Standard, "
-            Dim int As Integer
-            For int = 0 To 19
-                strSQL = strSQL & "Field" & int.ToString.PadLeft(2, "0"c) & ", "
+            Dim i As Integer
+            For i = 0 To 19
+                strSQL = strSQL & "Field" & i.ToString.PadLeft(2, "0"c) & ", "
             Next
 
             strSQL = strSQL.Remove(strSQL.Length - 2, 2)
@@ -216,10 +216,10 @@ Public Class cls_FirstRun
             ' 20.
             strSQL = strSQL & " ) " & "VALUES ('" & intLT.getMessage("lblStandard").Replace("'", "''") & "', '', 1,"
 
-            For int = 0 To 19
+            For i = 0 To 19
                 ' Labels are numbered from 1 while columns start at 0, e.g. Field00 gets the label
                 ' followed by " 1".
-                strSQL = strSQL & "'" & intLT.getMessage("lblField").Replace("'", "''") & " " + (int + 1).ToString & "', "
+                strSQL = strSQL & "'" & intLT.getMessage("lblField").Replace("'", "''") & " " + (i + 1).ToString & "', "
             Next
 
             strSQL = strSQL.Remove(strSQL.Length - 2, 2)

@@ -23,7 +23,7 @@ Partial Public Class frm_Choice
     Friend WithEvents limgLarge As System.Windows.Forms.ImageList
     Private Sub InitializeComponent()
         Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frm_Choice))
-        Dim trmpCat As Resco.Controls.RowTemplate = New Resco.Controls.RowTemplate
+        Dim tmplCat As Resco.Controls.RowTemplate = New Resco.Controls.RowTemplate
         Dim imgFavw As Resco.Controls.ImageCell = New Resco.Controls.ImageCell
         Dim txtNamew As Resco.Controls.TextCell = New Resco.Controls.TextCell
         Dim imgEditw As Resco.Controls.ImageCell = New Resco.Controls.ImageCell
@@ -117,7 +117,7 @@ Partial Public Class frm_Choice
         Me.ladvChoice.Location = New System.Drawing.Point(0, 54)
         Me.ladvChoice.SelectionMode = Resco.Controls.SelectionMode.MultiSimple
         Me.ladvChoice.Size = New System.Drawing.Size(240, 216)
-        trmpCat.BackColor = System.Drawing.Color.Transparent
+        tmplCat.BackColor = System.Drawing.Color.Transparent
         imgFavw.Alignment = Resco.Controls.Alignment.MiddleLeft
         imgFavw.AutoHeight = False
         imgFavw.AutoTransparent = True
@@ -160,14 +160,14 @@ Partial Public Class frm_Choice
         imgActionw.CellSource.ColumnIndex = 4
         imgActionw.ImageList = Nothing
         imgActionw.Name = "imgAction"
-        trmpCat.CellTemplates.Add(imgFavw)
-        trmpCat.CellTemplates.Add(txtNamew)
-        trmpCat.CellTemplates.Add(imgEditw)
-        trmpCat.CellTemplates.Add(imgDelw)
-        trmpCat.CellTemplates.Add(txtDescw)
-        trmpCat.CellTemplates.Add(imgActionw)
-        trmpCat.Height = 24
-        trmpCat.Name = "tmplCat"
+        tmplCat.CellTemplates.Add(imgFavw)
+        tmplCat.CellTemplates.Add(txtNamew)
+        tmplCat.CellTemplates.Add(imgEditw)
+        tmplCat.CellTemplates.Add(imgDelw)
+        tmplCat.CellTemplates.Add(txtDescw)
+        tmplCat.CellTemplates.Add(imgActionw)
+        tmplCat.Height = 24
+        tmplCat.Name = "tmplCat"
         imgFav.Alignment = Resco.Controls.Alignment.MiddleLeft
         imgFav.AutoHeight = False
         imgFav.AutoTransparent = True
@@ -199,7 +199,7 @@ Partial Public Class frm_Choice
         tmplCatnoedit.CellTemplates.Add(imgAction)
         tmplCatnoedit.Height = 24
         tmplCatnoedit.Name = "tmplCatNoEdit"
-        Me.ladvChoice.Templates.Add(trmpCat)
+        Me.ladvChoice.Templates.Add(tmplCat)
         Me.ladvChoice.Templates.Add(tmplCatnoedit)
         '
         'frm_Choice

@@ -27,8 +27,7 @@ Partial Public Class frm_DBAdd
     End Sub
 
     Private Sub frm_DBAdd_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim DB As String
-        Dim DBs() As String
+        Dim sCard As String
 
         Cursor.Current = Cursors.WaitCursor
 
@@ -39,9 +38,8 @@ Partial Public Class frm_DBAdd
 
         ' Each storage card entry later becomes the start of a path, because strFolderData is
         ' appended to the selected location text in both FillFileBox and Closing.
-        DBs = clsHelper.FindStorageCards(True)
-        For Each DB In DBs
-            CType(dtvDBAdd.Items("dtvcbxLocation"), Resco.Controls.ItemComboBox).Add(DB)
+        For Each sCard In clsHelper.FindStorageCards(True)
+            CType(dtvDBAdd.Items("dtvcbxLocation"), Resco.Controls.ItemComboBox).Add(sCard)
         Next
 
         ' FillFileBox is reached only through ItemChanged of this location item, so the file list

@@ -256,7 +256,7 @@ Public Class frm_Item
     End Function
 
     Private Sub LoadData()
-        Dim clsItem As DataRow
+        Dim drowItem As DataRow
         Dim i As Integer
 
         If bEdit = False Then
@@ -283,19 +283,19 @@ Public Class frm_Item
             lblItemCaption.Text = intLT.getMessage("lblItemCaption_Edit")
 
             '-- Get DataRow
-            clsItem = clsSafe.ItemLoad(intEditID)
+            drowItem = clsSafe.ItemLoad(intEditID)
 
             '-- Set Variables
-            dtvItem.Items.Item("dtvlnkCategory").Tag = clsItem.Item(1)
-            dtvItem.Items.Item("dtvlnkCategory").Text = GetCategory(CInt(clsItem.Item(1)))
-            dtvItem.Items.Item("dtvlnkCard").Text = CStr(clsItem.Item(2))
+            dtvItem.Items.Item("dtvlnkCategory").Tag = drowItem.Item(1)
+            dtvItem.Items.Item("dtvlnkCategory").Text = GetCategory(CInt(drowItem.Item(1)))
+            dtvItem.Items.Item("dtvlnkCard").Text = CStr(drowItem.Item(2))
 
             '-- Create fields with standard card
             '-- Set text for items
-            For i = 0 To AddFields(CStr(clsItem.Item(2))) - 1
+            For i = 0 To AddFields(CStr(drowItem.Item(2))) - 1
                 ' Stored columns are copied up to the card's field count. DBNull.ToString gives an
                 ' empty string.
-                dtvItem.Items.Item("dtvtxtField" & i.ToString.PadLeft(2, "0"c)).Text = clsItem.Item("Field" & i.ToString.PadLeft(2, "0"c)).ToString
+                dtvItem.Items.Item("dtvtxtField" & i.ToString.PadLeft(2, "0"c)).Text = drowItem.Item("Field" & i.ToString.PadLeft(2, "0"c)).ToString
             Next i
         End If
     End Sub

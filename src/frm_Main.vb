@@ -233,14 +233,14 @@ Public Class frm_Main
     ''' </summary>
     Private Sub setMenuList(ByVal MenuID As Integer)
         Dim rowAdd As Resco.Controls.Row
-        Dim strMenuLoc As System.Drawing.Point
+        Dim ptMenuLoc As System.Drawing.Point
 
         If sipMain.Enabled Then sipMain.Enabled = False
 
         Select Case MenuID
             Case 0
                 ' Load MenuSystemNew
-                strMenuLoc = New System.Drawing.Point(2, 145)
+                ptMenuLoc = New System.Drawing.Point(2, 145)
 
                 advL_MenuSys.DataRows.Clear()
 
@@ -271,13 +271,13 @@ Public Class frm_Main
                 rowAdd.Item(1) = intLT.getMessage("mitNewFile")
                 advL_MenuSys.DataRows.Insert(0, rowAdd)
 
-                advL_MenuSys.Location = strMenuLoc
+                advL_MenuSys.Location = ptMenuLoc
                 advL_MenuSys.Height = 123
                 advL_MenuSys.Width = 124
 
             Case 1
                 ' Load menuSystemProgram
-                strMenuLoc = New System.Drawing.Point(32, 84)
+                ptMenuLoc = New System.Drawing.Point(32, 84)
 
                 advL_MenuSys.DataRows.Clear()
 
@@ -311,13 +311,13 @@ Public Class frm_Main
                 rowAdd.Item(1) = intLT.getMessage("mitProgramPassword")
                 advL_MenuSys.DataRows.Insert(0, rowAdd)
 
-                advL_MenuSys.Location = strMenuLoc
+                advL_MenuSys.Location = ptMenuLoc
                 advL_MenuSys.Height = 184
                 advL_MenuSys.Width = 164
 
             Case 2
                 ' Load menuSystemExtra
-                strMenuLoc = New System.Drawing.Point(72, 177)
+                ptMenuLoc = New System.Drawing.Point(72, 177)
 
                 advL_MenuSys.DataRows.Clear()
 
@@ -339,7 +339,7 @@ Public Class frm_Main
                 rowAdd.Item(1) = intLT.getMessage("mitExtrasFirstSteps")
                 advL_MenuSys.DataRows.Insert(0, rowAdd)
 
-                advL_MenuSys.Location = strMenuLoc
+                advL_MenuSys.Location = ptMenuLoc
                 advL_MenuSys.Height = 91
                 advL_MenuSys.Width = 156
         End Select
@@ -932,19 +932,19 @@ Public Class frm_Main
         End If
 
         Dim iInsert As Integer = 1
-        Dim RowType As Integer
+        Dim iField As Integer
         Dim rowAdd As Resco.Controls.Row
         ' Card columns are named with a two-digit suffix. Field 3 reads "Type03" and "Field03"
         ' from the card and "Field03" from the item.
-        For RowType = 0 To objCard("FieldCount") - 1
+        For iField = 0 To objCard("FieldCount") - 1
             ' Type 2 fields become ValueRow rows and type 4 fields become PasswordRow rows. Other
             ' types and empty values add no row.
-            If objCard("Type" & RowType.ToString.PadLeft(2, "0") & "") = 2 Then
+            If objCard("Type" & iField.ToString.PadLeft(2, "0")) = 2 Then
                 ' Add ValueRow to ladvMain.DataRows
-                If objItem("Field" & RowType.ToString.PadLeft(2, "0") & "").ToString <> "" Then
+                If objItem("Field" & iField.ToString.PadLeft(2, "0")).ToString <> "" Then
                     rowAdd = New Resco.Controls.Row(2, 2, 2)
-                    rowAdd.Item(0) = objCard("Field" & RowType.ToString.PadLeft(2, "0") & "") & ":"
-                    rowAdd.Item(1) = objItem("Field" & RowType.ToString.PadLeft(2, "0") & "").ToString
+                    rowAdd.Item(0) = objCard("Field" & iField.ToString.PadLeft(2, "0")) & ":"
+                    rowAdd.Item(1) = objItem("Field" & iField.ToString.PadLeft(2, "0")).ToString
                     ' iInsert starts at 1 and grows with each added row, so fields stay in card
                     ' order directly under the header. For two filled fields below a header at row
                     ' 5, they land at rows 6 and 7.
@@ -953,12 +953,12 @@ Public Class frm_Main
                 End If
             End If
 
-            If objCard("Type" & RowType.ToString.PadLeft(2, "0") & "") = 4 Then
+            If objCard("Type" & iField.ToString.PadLeft(2, "0")) = 4 Then
                 ' Add PasswordRow to ladvMain.DataRows
-                If objItem("Field" & RowType.ToString.PadLeft(2, "0") & "").ToString <> "" Then
+                If objItem("Field" & iField.ToString.PadLeft(2, "0")).ToString <> "" Then
                     rowAdd = New Resco.Controls.Row(3, 3, 3)
-                    rowAdd.Item(0) = objCard("Field" & RowType.ToString.PadLeft(2, "0") & "") & ":"
-                    rowAdd.Item(1) = objItem("Field" & RowType.ToString.PadLeft(2, "0") & "").ToString
+                    rowAdd.Item(0) = objCard("Field" & iField.ToString.PadLeft(2, "0")) & ":"
+                    rowAdd.Item(1) = objItem("Field" & iField.ToString.PadLeft(2, "0")).ToString
                     ' Column 1 keeps the plain password and column 2, which the PasswordRow text
                     ' cell displays, starts masked with one asterisk per character. For example
                     ' "abc12" shows as "*****".

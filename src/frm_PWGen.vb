@@ -24,7 +24,7 @@ Partial Public Class frm_PWGen
         Me.ToolBarType = ToolBarType
     End Sub
 
-    Private Sub frm_Item_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_PWGen_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         AddHandler Locked, AddressOf LockScreen
         AddHandler UnLocked, AddressOf UnlockScreen
@@ -140,7 +140,7 @@ Partial Public Class frm_PWGen
         End Select
     End Sub
 
-    Private Sub frm_Item_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm_PWGen_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' While the safe is locked the close is cancelled with a disabled sound, so the form can
         ' only close after unlocking, and the helper is released only then.
         If clsSafe.LOCKED Then

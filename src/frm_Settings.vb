@@ -43,7 +43,7 @@ Public Class frm_Settings
         Me.ToolBarType = ToolBarType
     End Sub
 
-    Private Sub frm_Choice_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_Settings_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Cursor.Current = Cursors.WaitCursor
 
         'Textwerte laden
