@@ -483,20 +483,18 @@ Public Class cls_SettingsDB
     End Function
 
     Function SafeGetList() As DataTable
-        Dim drSQL As SqlCeDataAdapter
+        Dim daSQL As SqlCeDataAdapter
         Dim dsSQL As DataSet
-        Dim dtSQL As DataTable
 
-        drSQL = New SqlCeDataAdapter()
+        daSQL = New SqlCeDataAdapter()
         dsSQL = New DataSet("Safes")
 
-        drSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Safes ORDER BY Name", cnSQL)
-        drSQL.Fill(dsSQL)
-        drSQL.Dispose()
-        drSQL = Nothing
-        dtSQL = dsSQL.Tables(0)
+        daSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Safes ORDER BY Name", cnSQL)
+        daSQL.Fill(dsSQL)
+        daSQL.Dispose()
+        daSQL = Nothing
 
-        Return dtSQL
+        Return dsSQL.Tables(0)
     End Function
 
     ''' <summary>
@@ -555,7 +553,7 @@ Public Class cls_SettingsDB
             Do While drSQL.Read
                 Path = drSQL.GetSqlString(2).ToString
                 Safe = CBool(drSQL.GetSqlInt32(3).Value)
-                strReturn = drSQL.GetString(1).ToString
+                strReturn = drSQL.GetString(1)
                 intActive = drSQL.GetSqlInt32(0).Value
             Loop
             drSQL.Close()
@@ -566,7 +564,7 @@ Public Class cls_SettingsDB
                 If drSQL.Read Then
                     Path = drSQL.GetSqlString(2).ToString
                     Safe = CBool(drSQL.GetSqlInt32(3).Value)
-                    strReturn = drSQL.GetString(1).ToString
+                    strReturn = drSQL.GetString(1)
                     intActive = drSQL.GetSqlInt32(0).Value
                 End If
             End If
@@ -774,45 +772,41 @@ Public Class cls_SettingsDB
     'Cards-------------------------------------------------------------------------------
 
     Public Function CardsGetList() As DataTable
-        Dim drSQL As SqlCeDataAdapter
+        Dim daSQL As SqlCeDataAdapter
         Dim dsSQL As DataSet
-        Dim dtSQL As DataTable
 
-        drSQL = New SqlCeDataAdapter()
+        daSQL = New SqlCeDataAdapter()
         dsSQL = New DataSet("Cards")
 
-        drSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Cards ORDER BY Name", cnSQL)
-        drSQL.Fill(dsSQL)
-        drSQL.Dispose()
-        drSQL = Nothing
-        dtSQL = dsSQL.Tables(0)
+        daSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Cards ORDER BY Name", cnSQL)
+        daSQL.Fill(dsSQL)
+        daSQL.Dispose()
+        daSQL = Nothing
 
-        Return dtSQL
+        Return dsSQL.Tables(0)
     End Function
 
     Public Function CardsGetCard(ByVal Name As String) As DataRow
-        Dim drSQL As SqlCeDataAdapter
+        Dim daSQL As SqlCeDataAdapter
         Dim dsSQL As DataSet
-        Dim drDR As DataRow
 
-        drSQL = New SqlCeDataAdapter()
+        daSQL = New SqlCeDataAdapter()
         dsSQL = New DataSet("Card")
 
-        drSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Cards WHERE Name = @Name", cnSQL)
-        drSQL.SelectCommand.Parameters.AddWithValue("@Name", Name)
-        drSQL.Fill(dsSQL)
+        daSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Cards WHERE Name = @Name", cnSQL)
+        daSQL.SelectCommand.Parameters.AddWithValue("@Name", Name)
+        daSQL.Fill(dsSQL)
         ' An unknown card name falls back to the card named by the localized "lblStandard" text.
         ' If that is missing too, Rows(0) throws.
         If dsSQL.Tables(0).Rows.Count = 0 Then
-            drSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Cards WHERE Name = @Name", cnSQL)
-            drSQL.SelectCommand.Parameters.AddWithValue("@Name", intLT.getMessage("lblStandard"))
-            drSQL.Fill(dsSQL)
+            daSQL.SelectCommand = New SqlCeCommand("SELECT * FROM Cards WHERE Name = @Name", cnSQL)
+            daSQL.SelectCommand.Parameters.AddWithValue("@Name", intLT.getMessage("lblStandard"))
+            daSQL.Fill(dsSQL)
         End If
-        drSQL.Dispose()
-        drSQL = Nothing
-        drDR = dsSQL.Tables(0).Rows(0)
+        daSQL.Dispose()
+        daSQL = Nothing
 
-        Return drDR
+        Return dsSQL.Tables(0).Rows(0)
     End Function
 
     Public Function CardsGetIcon(ByVal Name As String) As String
