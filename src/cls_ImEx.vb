@@ -154,7 +154,7 @@ Public Class cls_ImEx
             dset.ReadXml(Path)
 
             Try
-                Dim TestData As Byte() = System.Text.Encoding.Default.GetBytes(CStr(dset.Tables(1).Rows(0).Item(1)).ToCharArray)
+                Dim TestData As Byte() = System.Text.Encoding.Default.GetBytes(CStr(dset.Tables(1).Rows(0).Item(1)))
                 clsCrypto.Decrypt(Password, TestData)
             Catch ex As Exception
                 dset = Nothing

@@ -355,7 +355,7 @@ Public Class cls_SafeDB
                 ' If several rows are active, the first one read wins. When no row is active, the
                 ' result is 0 and Name keeps its previous value.
                 If DRead.Read Then
-                    Name = DRead.GetString(1).ToString
+                    Name = DRead.GetString(1)
                     Return DRead.GetSqlInt32(0).Value
                 Else
                     Return 0

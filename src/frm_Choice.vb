@@ -297,9 +297,9 @@ Partial Public Class frm_Choice
                     ' limgLarge image index shown in cell 0 and read back as the safe flag when
                     ' editing.
                     If Not drw.Item("Encrypted") = 0 Then
-                        CType(rowT, Resco.Controls.Row).Item(3) = 1
+                        rowT.Item(3) = 1
                     Else
-                        CType(rowT, Resco.Controls.Row).Item(3) = 0
+                        rowT.Item(3) = 0
                     End If
                     Me.ladvChoice.DataRows.Add(rowT)
                 Next
@@ -324,12 +324,12 @@ Partial Public Class frm_Choice
                         rowT = New Resco.Controls.Row(1, 1, 4)
                     Else
                         rowT = New Resco.Controls.Row(0, 0, 5)
-                        CType(rowT, Resco.Controls.Row).Item(4) = 9
+                        rowT.Item(4) = 9
                     End If
                     intIcon = CType(frmLogIn.htIcons((drw.Item("Icon")).ToString), Integer)
-                    CType(rowT, Resco.Controls.Row).Item(3) = intIcon
-                    CType(rowT, Resco.Controls.Row).Item(1) = drw.Item("Name")
-                    CType(rowT, Resco.Controls.Row).Item(2) = intLT.getMessage("dtvCardscbxFields") & " " & drw.Item("FieldCount")
+                    rowT.Item(3) = intIcon
+                    rowT.Item(1) = drw.Item("Name")
+                    rowT.Item(2) = intLT.getMessage("dtvCardscbxFields") & " " & drw.Item("FieldCount")
                     Me.ladvChoice.DataRows.Add(rowT)
                 Next
             'File
@@ -388,14 +388,14 @@ Partial Public Class frm_Choice
                 For Each drw In clsSafe.CategoryListFull.Rows 'Write categories out
                     rowT = New Resco.Controls.Row(0, 0, 6)
                     intIcon = frmLogIn.htIcons(drw("Icon").ToString)
-                    CType(rowT, Resco.Controls.Row).Item(3) = intIcon
+                    rowT.Item(3) = intIcon
                     ' The icon image itself is kept in column 5 so that selecting the row can hand
                     ' it back through imgIcon.
-                    CType(rowT, Resco.Controls.Row).Item(5) = frmLogIn.limgIcons.Images(intIcon)
-                    CType(rowT, Resco.Controls.Row).Item(0) = drw.Item("ID")
-                    CType(rowT, Resco.Controls.Row).Item(1) = drw.Item("Name")
-                    CType(rowT, Resco.Controls.Row).Item(2) = drw.Item("Description")
-                    With CType(rowT, Resco.Controls.Row)
+                    rowT.Item(5) = frmLogIn.limgIcons.Images(intIcon)
+                    rowT.Item(0) = drw.Item("ID")
+                    rowT.Item(1) = drw.Item("Name")
+                    rowT.Item(2) = drw.Item("Description")
+                    With rowT
                         ' An empty description is replaced by the record count alone. Otherwise
                         ' the count goes on a second line, e.g. "Private" becomes "Private" + line
                         ' break + "<lblRecords> 4".
@@ -405,7 +405,7 @@ Partial Public Class frm_Choice
                             .Item(2) = .Item(2) & vbCrLf & intLT.getMessage("lblRecords") & " " & clsSafe.ItemCount(drw.Item(0))
                         End If
                     End With
-                    CType(rowT, Resco.Controls.Row).Item(4) = drw.Item("CardDefault")
+                    rowT.Item(4) = drw.Item("CardDefault")
                     Me.ladvChoice.DataRows.Add(rowT)
                 Next
         End Select

@@ -395,7 +395,7 @@ Public Class frm_File
                             ' The last path segment becomes the default name: "\My
                             ' Documents\a.txt" splits into "", "My Documents" and "a.txt", and
                             ' "a.txt" is used.
-                            Dim arrPath As String() = CType(dlgFile.FileName.Split(pathDelimiter, "/"c), String())
+                            Dim arrPath As String() = dlgFile.FileName.Split(pathDelimiter, "/"c)
                             dtvFile.Items("dtvtxtName").Text = arrPath(arrPath.Length - 1)
                             ' Disable changing the filetype
                             dtvFile.Items("dtvcbxType").Enabled = False

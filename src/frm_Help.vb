@@ -58,7 +58,6 @@ Public Class frm_Help
         ' Zusammenfassung anzeigen
         Me.bShowOverview = Overview
 
-        Dim insX As Integer
         Dim mnuNewMenuItem As MenuItem
         Dim insZ As Integer
 

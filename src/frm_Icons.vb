@@ -26,7 +26,6 @@ Public Class frm_Icons : Inherits System.Windows.Forms.Form
     Friend strIconName As String = ""
 
     Private Sub frm_Icons_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim litem As OpenNETCF.Windows.Forms.ListItem
         Dim i As Integer
         Dim llist As OpenNETCF.Windows.Forms.ListBoxEx
 
@@ -53,8 +52,7 @@ Public Class frm_Icons : Inherits System.Windows.Forms.Form
         llist.Items.Add(intLT.getMessage("lblNoneOfAvailableIcons"))
 
         For i = 0 To limgIcons.Images.Count - 1
-            litem = New OpenNETCF.Windows.Forms.ListItem(strarrIcons(i), i)
-            llist.Items.Add(litem)
+            llist.Items.Add(New OpenNETCF.Windows.Forms.ListItem(strarrIcons(i), i))
             ' The icon named by strIconName is preselected; if strIconName equals strarrIcons(2),
             ' SelectedIndex becomes 3.
             If strarrIcons(i) = strIconName Then llist.SelectedIndex = i + 1

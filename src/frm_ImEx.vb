@@ -244,8 +244,7 @@ Public Class frm_ImEx
         For Each sFile In clsHelper.FindFilesInFolder(Path, Extension)
             CType(dtvImEx.Items("dtvcbxFile"), Resco.Controls.ItemComboBox).Add(sFile)
         Next sFile
-        ' Items is cast to Array only to read its Length, which is the count of files just added.
-        If CType(CType(dtvImEx.Items("dtvcbxFile"), Resco.Controls.ItemComboBox).Items, Array).Length > 0 Then
+        If CType(dtvImEx.Items("dtvcbxFile"), Resco.Controls.ItemComboBox).Items.Length > 0 Then
             dtvImEx.Items("dtvcbxFile").Enabled = True
             CType(dtvImEx.Items("dtvcbxFile"), Resco.Controls.ItemComboBox).SelectedIndex = 0
         Else : dtvImEx.Items("dtvcbxFile").Enabled = False

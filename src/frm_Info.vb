@@ -136,7 +136,6 @@ Public Class frm_Info
     ''' toolbar buttons.
     ''' </summary>
     Private Sub frm_Info_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim l_ToolBar As ToolBar
         Dim strAssemblyName As String
         Dim strName() As String
 
@@ -189,10 +188,7 @@ Public Class frm_Info
         strName = strAssemblyName.Split(",")
         Me.lblVersNr.Text = strName(1) & " " & System.Globalization.CultureInfo.CurrentCulture.ToString()
         'Show ToolBarButtons
-        l_ToolBar = Me.tbarMain
-        ' The toolbar is filled through a local reference and then assigned back to tbarMain.
-        FillToolBar(l_ToolBar, Me.ToolBarType)
-        Me.tbarMain = l_ToolBar
+        FillToolBar(Me.tbarMain, Me.ToolBarType)
 
         Cursor.Current = Cursors.Default
     End Sub

@@ -490,7 +490,7 @@ Partial Public Class frm_LogIn
 
       ' The password item gets focus back after every menu action except menu 1, row 2 (card
       ' import/export). This relies on Text still holding the menu ID at this point.
-      If Me.dtvLogIn.Items.Item("dtvtxtPassword").Visible And Not (CStr(Me.advL_MenuSys.Text) = "1" And CInt(e.RowIndex) = 2) Then
+      If Me.dtvLogIn.Items.Item("dtvtxtPassword").Visible And Not (Me.advL_MenuSys.Text = "1" And e.RowIndex = 2) Then
          Me.dtvLogIn.Items.Item("dtvtxtPassword").SetFocus()
       End If
 

@@ -814,8 +814,7 @@ Public Class frm_Main
         ' Row templates are chosen by name. Cell indexes follow the order in which the designer
         ' added the cells: 0 icon, 1 title, 2 edit, 3 delete, 4 details for headers, and 1 value,
         ' 2 copy for detail rows.
-        Dim strTemp As String = e.DataRow.Template.Name
-        Select Case strTemp
+        Select Case e.DataRow.Template.Name
             Case "HeaderClosed"
                 Select Case e.CellIndex
                     Case 0, 1

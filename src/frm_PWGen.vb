@@ -101,18 +101,13 @@ Partial Public Class frm_PWGen
             Case TBARITEM.HELP
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
-                Dim limgSmall As ImageList
-                With frmLogIn
-                    limgSmall = .limgSmall
-                    ' The lock help topic is listed only in safe mode, matching the toolbar that
-                    ' has a lock button.
-                    If clsSafe.SAFE Then
-                        ShowHelp(Nothing, limgSmall, TBARTYPE.BACKHELPLOCK, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp", "Help_cmdLock"}, False, False)
-                    Else
-                        ShowHelp(Nothing, limgSmall, TBARTYPE.BACKHELP, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp"}, False, False)
-                    End If
-                    .limgSmall = limgSmall
-                End With
+                ' The lock help topic is listed only in safe mode, matching the toolbar that
+                ' has a lock button.
+                If clsSafe.SAFE Then
+                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.BACKHELPLOCK, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp", "Help_cmdLock"}, False, False)
+                Else
+                    ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.BACKHELP, "lblHelpCaption", New String() {"Help_PWGen1", "Help_PWGen2", "Help_PWGen3", "Help_PWGen4", "Help_PWGen5", "Help_cmdBack", "Help_cmdHelp"}, False, False)
+                End If
                 ' Assumes the help button sits at position 1 and clears its pushed state once help
                 ' has closed.
                 tbarMain.Buttons(1).Pushed = False

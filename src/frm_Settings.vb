@@ -83,8 +83,7 @@ Public Class frm_Settings
 
         ' The combo box is filled with the card names before the saved name is selected, so the
         ' selection can match one of the entries.
-        Dim allStorages As String() = clsHelper.FindStorageCards(True)
-        For Each storage As String In allStorages
+        For Each storage As String In clsHelper.FindStorageCards(True)
             DirectCast(dtvSettings.Items("dtvcbxDefaultStorage"), ItemComboBox).Add(storage)
         Next
         DirectCast(dtvSettings.Items("dtvcbxDefaultStorage"), ItemComboBox).SelectedItem = cls_SDB.DEFAULTSTORAGE
@@ -148,11 +147,10 @@ Public Class frm_Settings
             Case TBARITEM.HELP
                 Cursor.Current = Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
-                Dim frmLog As frm_LogIn = frmLogIn
                 ' Help pages are passed as message keys, and the image list of frmLogIn is reused
                 ' for the dialog.
                 ShowHelp(Nothing, _
-                         frmLog.limgSmall, _
+                         frmLogIn.limgSmall, _
                          ToolBarType, _
                          "lblHelpCaption", _
                          New String() {"Help_Settings1", "Help_Settings2", "Help_Settings3", "Help_Settings4", "Help_Settings5", "Help_Settings6", "Help_Settings7", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp"}, _
