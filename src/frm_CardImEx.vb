@@ -114,8 +114,8 @@ Public Class frm_CardImEx
     End Sub
 
     Private Sub tbarMain_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbarMain.ButtonClick
-        ' Buttons are told apart by image index: 5 cancels, 6 confirms, 0 opens help and 2 locks.
-        ' Setting DialogResult closes the dialog and raises Closing, where the real work happens.
+        ' Buttons are told apart by image index. Setting DialogResult closes the dialog and raises
+        ' Closing, where the real work happens.
         Select Case e.Button.ImageIndex
             Case TBARITEM.CANCEL
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel

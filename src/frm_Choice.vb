@@ -161,8 +161,7 @@ Partial Public Class frm_Choice
 #Region "Toolbar"
 #Region "Toolbar Handling"
     Private Sub tbarMain_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbarMain.ButtonClick
-        ' Buttons are told apart by ImageIndex, not by their position: 3 is Back, 4 is OK, 0 is
-        ' Help and 2 is Lock.
+        ' Buttons are told apart by ImageIndex, not by their position.
         Select Case e.Button.ImageIndex
             Case TBARITEM.BACK
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel

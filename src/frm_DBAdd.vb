@@ -74,9 +74,8 @@ Partial Public Class frm_DBAdd
         HelpTexts(3) = "Help_cmdOK"
         HelpTexts(4) = "Help_cmdHelp"
 
-        ' Buttons are told apart by ImageIndex, not by position: 5 cancels, 6 confirms and 0 shows
-        ' help; setting DialogResult ends the modal dialog and leads into frm_DBAdd_Closing, where
-        ' the real work happens.
+        ' Buttons are told apart by ImageIndex, not by position; setting DialogResult ends the
+        ' modal dialog and leads into frm_DBAdd_Closing, where the real work happens.
         Select Case e.Button.ImageIndex
             Case TBARITEM.CANCEL
                 Me.DialogResult = Windows.Forms.DialogResult.Cancel

@@ -268,8 +268,8 @@ Public Class frm_Help
     End Sub
 
     ''' <summary>
-    ''' The button is identified by its image index. Close and Keys return OK, and Lock returns
-    ''' Cancel so the caller can tell the two apart. Other buttons do nothing.
+    ''' The button is identified by its image index. Close (the help button) and OK return OK, and
+    ''' Cancel returns Cancel so the caller can tell the two apart. Other buttons do nothing.
     ''' </summary>
     Private Sub tbarMain_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbarMain.ButtonClick
 

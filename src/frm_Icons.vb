@@ -119,8 +119,7 @@ Public Class frm_Icons : Inherits System.Windows.Forms.Form
     End Sub
 
     Private Sub tbarMain_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbarMain.ButtonClick
-        ' Buttons are told apart by ImageIndex rather than position: 3 accepts, 0 shows help, and
-        ' 2 locks the screen.
+        ' Buttons are told apart by ImageIndex rather than position; Back accepts.
         Select Case e.Button.ImageIndex
             Case TBARITEM.BACK
                 Me.DialogResult = DialogResult.OK

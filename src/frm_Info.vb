@@ -231,8 +231,8 @@ Public Class frm_Info
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 'show help
                 If Not (clsSafe Is Nothing) Then
-                    ' With SAFE set, help lists six topics including the lock button and is passed
-                    ' 8; otherwise it lists five topics and is passed 9.
+                    ' With SAFE set, help lists six topics including the lock button and gets the
+                    ' layout with lock; otherwise it lists five topics.
                     If clsSafe.SAFE Then
                         ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELPLOCK, "lblHelpCaption", New String() {"Help_Info1", "Help_Info2", "Help_Info3", "Help_cmdCancel", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                     Else

@@ -24,7 +24,7 @@ Partial Public Class frm_LogIn
    Private frmMain As frm_Main
    ''' <summary>
    ''' Path, protection flag and number of the active database, written by the SafeGetActive call in
-   ''' LoadActiveDB. cmdLogIn_Click reads them, and no other shown code assigns them.
+   ''' LoadActiveDB. cmdLogIn_Click reads them, and no other code assigns them.
    ''' </summary>
    Private strPathActiveDB As String
    ''' <summary>

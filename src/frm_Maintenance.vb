@@ -199,8 +199,8 @@ Public Class frm_Maintenance
     End Sub
 
     Private Sub tbarMain_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tbarMain.ButtonClick
-        ' Buttons are told apart by their image index: 5 cancels, 6 confirms, 0 shows help and 2
-        ' locks. Setting DialogResult leads into Closing, where the work is done.
+        ' Buttons are told apart by their image index. Setting DialogResult leads into Closing,
+        ' where the work is done.
         Select Case e.Button.ImageIndex
             Case TBARITEM.CANCEL
                 Me.DialogResult = DialogResult.Cancel

@@ -1,6 +1,6 @@
 ' Stand-in for the AdvancedList control of Resco.Controls (Resco mobile controls for the .NET
 ' Compact Framework): a list that draws each data row with a row template of cells (image, text,
-' separator) and reports taps on a cell. Written from the calls in src/; called members only.
+' separator) and reports taps on a cell. Called members only.
 Imports System.Drawing
 Imports System.Windows.Forms
 

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Test data: the text keys the program's screens and messages ask for (Messages, from
 ''' int_pW_LanguageText.getMessage calls) and the help pages they show (Help, the keys handed to
-''' ShowHelp), as listed when the program was taken over.
+''' ShowHelp).
 ''' </summary>
 Public Module TextKeys
 
