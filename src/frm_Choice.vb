@@ -150,11 +150,9 @@ Partial Public Class frm_Choice
     End Sub
     'Set Text
     Private Sub LoadText()
-        Dim intLTx As int_pW_LanguageText = intLT
-        Me.cmdBack.Text = intLTx.getMessage("cmdBack")
+        Me.cmdBack.Text = intLT.getMessage("cmdBack")
         ' In database mode Add shows only its image, since the designer gives it no text.
-        If Not Choice = CHOICETYPE.Database Then Me.cmdAdd.Text = intLTx.getMessage("cmdAdd")
-        intLTx = Nothing
+        If Not Choice = CHOICETYPE.Database Then Me.cmdAdd.Text = intLT.getMessage("cmdAdd")
     End Sub
 #End Region
 

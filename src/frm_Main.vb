@@ -200,15 +200,11 @@ Public Class frm_Main
     End Sub
 
     Private Sub LoadText()
-        Dim objText As int_pW_LanguageText = intLT
-
         ' Language Texts
-        mitNew.Text = objText.getMessage("mitNew")
-        mitProgram.Text = objText.getMessage("mitProgram")
-        mitExtras.Text = objText.getMessage("mitExtras")
-        cmdCategory.Text = objText.getMessage("cmdCategory")
-
-        objText = Nothing
+        mitNew.Text = intLT.getMessage("mitNew")
+        mitProgram.Text = intLT.getMessage("mitProgram")
+        mitExtras.Text = intLT.getMessage("mitExtras")
+        cmdCategory.Text = intLT.getMessage("cmdCategory")
     End Sub
 
 #Region " Menü "

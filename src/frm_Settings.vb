@@ -56,41 +56,40 @@ Public Class frm_Settings
         FillToolBar(tbarMain, ToolBarType)
 
         'Einstellungswerte laden
-        Dim cls_SDB As cls_SettingsDB = clsSettings
 
         ' When the data is locked, dtvSettings is hidden so no stored value shows before the
         ' password is entered.
-        DirectCast(dtvSettings.Items("dtvchkSafeMode"), ItemCheckBox).Checked = cls_SDB.SAFEMODE
-        If cls_SDB.SAFEMODE Then dtvSettings.Visible = False
+        DirectCast(dtvSettings.Items("dtvchkSafeMode"), ItemCheckBox).Checked = clsSettings.SAFEMODE
+        If clsSettings.SAFEMODE Then dtvSettings.Visible = False
         ' Both boxes get the stored password, so pressing OK without retyping still passes the
         ' equality check in Closing.
-        dtvSettings.Items("dtvtxtPass").Text = cls_SDB.PASSWORD
-        dtvSettings.Items("dtvtxtPassRep").Text = cls_SDB.PASSWORD
+        dtvSettings.Items("dtvtxtPass").Text = clsSettings.PASSWORD
+        dtvSettings.Items("dtvtxtPassRep").Text = clsSettings.PASSWORD
         DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).Add(("5 " & intLT.getMessage("lblMinutes")))
         DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).Add(("15 " & intLT.getMessage("lblMinutes")))
         DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).Add(("30 " & intLT.getMessage("lblMinutes")))
         DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).Add(("60 " & intLT.getMessage("lblMinutes")))
         ' The items must be added before this line so the index can select one. IDLETIME is stored
         ' as a list index, not in minutes. For example, 2 selects the 30 minutes entry.
-        DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).SelectedIndex = cls_SDB.IDLETIME
+        DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).SelectedIndex = clsSettings.IDLETIME
         DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).Add(intLT.getMessage("dtvSettingscbxFontsize_Tiny"))
         DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).Add(intLT.getMessage("dtvSettingscbxFontsize_Small"))
         DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).Add(intLT.getMessage("dtvSettingscbxFontsize_Normal"))
         DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).Add(intLT.getMessage("dtvSettingscbxFontsize_Large"))
         ' FONTSIZE is stored with an offset of two. -2 gives Tiny (index 0), 0 gives Normal (index
         ' 2) and 1 gives Large (index 3). Closing subtracts 2 again.
-        DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).SelectedIndex = cls_SDB.FONTSIZE + 2
+        DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).SelectedIndex = clsSettings.FONTSIZE + 2
 
         ' The combo box is filled with the card names before the saved name is selected, so the
         ' selection can match one of the entries.
         For Each storage As String In clsHelper.FindStorageCards(True)
             DirectCast(dtvSettings.Items("dtvcbxDefaultStorage"), ItemComboBox).Add(storage)
         Next
-        DirectCast(dtvSettings.Items("dtvcbxDefaultStorage"), ItemComboBox).SelectedItem = cls_SDB.DEFAULTSTORAGE
+        DirectCast(dtvSettings.Items("dtvcbxDefaultStorage"), ItemComboBox).SelectedItem = clsSettings.DEFAULTSTORAGE
 
-        DirectCast(dtvSettings.Items("dtvchkEnableSound"), ItemCheckBox).Checked = cls_SDB.SOUND
+        DirectCast(dtvSettings.Items("dtvchkEnableSound"), ItemCheckBox).Checked = clsSettings.SOUND
 
-        If cls_SDB.SAFEMODE Then
+        If clsSettings.SAFEMODE Then
             ' dtvSafeMode is placed off to the right in the designer. Moving it to x=0 lays it
             ' over dtvSettings.
             dtvSafeMode.Location = New Point(0, 36)
@@ -98,8 +97,6 @@ Public Class frm_Settings
             dtvSafeMode.Items("dtvtxtPass").SetFocus()
         End If
 
-        ' Clears only the local reference. clsSettings itself is kept.
-        cls_SDB = Nothing
         Cursor.Current = Cursors.Default
     End Sub
     ''' <summary>
@@ -198,12 +195,11 @@ Public Class frm_Settings
     Private Sub frm_Settings_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Cancel closes at once, with no validation and nothing written to clsSettings.
         If Me.DialogResult = Windows.Forms.DialogResult.Cancel Then Return
-        Dim cls_SDB As cls_SettingsDB = clsSettings
 
         ' Locked state: each path below sets e.Cancel, so the first OK never closes the form.
         If dtvSafeMode.Visible Then
             'Soll Appdata entsperrt werden?
-            If dtvSafeMode.Items("dtvtxtPass").Text = cls_SDB.PASSWORD Then
+            If dtvSafeMode.Items("dtvtxtPass").Text = clsSettings.PASSWORD Then
                 'Passwort in Ordnung-> Ebenen entsperren
                 LockCount(True)
                 dtvSafeMode.Visible = False
@@ -238,8 +234,8 @@ Public Class frm_Settings
                     ' Both entries must match exactly. For example, "abc" against "abd" clears
                     ' only the repeat box and refocuses it.
                     If dtvSettings.Items("dtvtxtPass").Text = dtvSettings.Items("dtvtxtPassRep").Text Then
-                        cls_SDB.SAFEMODE = True
-                        cls_SDB.PASSWORD = dtvSettings.Items("dtvtxtPass").Text
+                        clsSettings.SAFEMODE = True
+                        clsSettings.PASSWORD = dtvSettings.Items("dtvtxtPass").Text
                     Else
                         MessageBox.Show(intLT.getMessage("msgErr_PasswordsNotIdentical"), intLT.getMessage("msgCapt_Error"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                         dtvSettings.Items("dtvtxtPassRep").Text = ""
@@ -257,19 +253,18 @@ Public Class frm_Settings
                 End If
             Else
                 ' Turning safe mode off also clears the stored password.
-                cls_SDB.SAFEMODE = False
-                cls_SDB.PASSWORD = ""
+                clsSettings.SAFEMODE = False
+                clsSettings.PASSWORD = ""
             End If
             ' Stored as the list index, the reverse of the Load mapping.
-            cls_SDB.IDLETIME = DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).SelectedIndex
-            cls_SDB.DEFAULTSTORAGE = DirectCast(dtvSettings.Items("dtvcbxDefaultStorage"), ItemComboBox).SelectedItem.ToString
-            cls_SDB.SOUND = DirectCast(dtvSettings.Items("dtvchkEnableSound"), ItemCheckBox).Checked
+            clsSettings.IDLETIME = DirectCast(dtvSettings.Items("dtvcbxIdleTime"), ItemComboBox).SelectedIndex
+            clsSettings.DEFAULTSTORAGE = DirectCast(dtvSettings.Items("dtvcbxDefaultStorage"), ItemComboBox).SelectedItem.ToString
+            clsSettings.SOUND = DirectCast(dtvSettings.Items("dtvchkEnableSound"), ItemCheckBox).Checked
             ' For example, Small at index 1 is stored as -1.
-            cls_SDB.FONTSIZE = DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).SelectedIndex - 2
+            clsSettings.FONTSIZE = DirectCast(dtvSettings.Items("dtvcbxFontsize"), ItemComboBox).SelectedIndex - 2
             ' Persists only after every field has been assigned. Each path that cancels the close
             ' returns before reaching this line.
-            cls_SDB.SaveSettings()
+            clsSettings.SaveSettings()
         End If
-        cls_SDB = Nothing
     End Sub
 End Class
