@@ -125,8 +125,8 @@ Public Class frm_CardImEx
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
                 SoundHint(SOUNDTYPE.MENUOPEN)
                 If Not clsSafe Is Nothing Then
-                    ' The help list includes the lock button entry and uses the TBARTYPE.CANCELOKHELPLOCK toolbar
-                    ' only when clsSafe reports SAFE; otherwise the lock entry is left out.
+                    ' The help list includes the lock button entry and uses the CANCELOKHELPLOCK
+                    ' toolbar only when clsSafe reports SAFE; otherwise the lock entry is left out.
                     If clsSafe.SAFE Then
                         ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.CANCELOKHELPLOCK, "lblHelpCaption", New String() {"Help_CardImEx1", "Help_CardImEx2", "Help_CardImEx3", "Help_CardImEx4", "Help_CardImEx5", "Help_cmdCancel", "Help_cmdOK", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                     Else

@@ -260,8 +260,8 @@ Public Class frm_Details
                         ' The window is set to Normal while help is shown and maximized
                         ' afterwards, whatever its earlier state.
                         Me.WindowState = FormWindowState.Normal
-                        ' Help_cmdLock and the BACKHELPLOCK toolbar are added only when the lock icon
-                        ' exists, which matches the removal in Load.
+                        ' Help_cmdLock and the BACKHELPLOCK toolbar are added only when the lock
+                        ' icon exists, which matches the removal in Load.
                         If clsSafe.SAFE Then
                             ShowHelp(Nothing, frmLogIn.limgSmall, TBARTYPE.BACKHELPLOCK, "lblHelpCaption", New String() {"Help_Details1", "Help_Details2", "Help_Details3", "Help_Details4", "Help_cmdBack", "Help_cmdHelp", "Help_cmdLock"}, False, False)
                         Else

@@ -56,7 +56,6 @@ Public Class frm_Settings
         FillToolBar(tbarMain, ToolBarType)
 
         'Einstellungswerte laden
-
         ' When the data is locked, dtvSettings is hidden so no stored value shows before the
         ' password is entered.
         DirectCast(dtvSettings.Items("dtvchkSafeMode"), ItemCheckBox).Checked = clsSettings.SAFEMODE
